@@ -1,0 +1,82 @@
+Imports System.Data.OleDb
+Imports System.Math
+
+Public Class frmSetupInformation
+
+    Private Sub frmSetupInformation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' Display the current Database name and no of records and
+        ' the levels of fuzziness.
+
+        ' DataBase Name should fit into two lines. If it's larger than 2 lines
+        ' then break it at the directory separators.
+        If Address.gvDataBaseName.Length > 43 Then
+            Dim Idx1, Idx2, x As Integer
+
+            Idx1 = 0
+            Idx2 = 0
+            While Idx2 < 43
+                ' Keeps the last backslash at or before position 43; backslashes at 2, 20, 40 and
+                ' 50 leave Idx1 at 40.
+                Idx2 = Address.gvDataBaseName.IndexOf("\", Idx1 + 1)
+                If Idx2 > 43 Or Idx2 = -1 Then Exit While
+                Idx1 = Idx2
+            End While
+
+            If Address.gvDataBaseName.Length > 86 Then
+                x = Idx1 : Idx2 = 0
+                While Idx2 < 86
+                    ' Same search for a second break, starting after the first and ending at
+                    ' position 86.
+                    Idx2 = Address.gvDataBaseName.IndexOf("\", x + 1)
+                    If Idx2 > 86 Or Idx2 = -1 Then Exit While
+                    x = Idx2
+                End While
+                DBName.Text = Address.gvDataBaseName.Substring(0, Idx1) & " " & _
+                    Address.gvDataBaseName.Substring(Idx1 + 1, x - Idx1) & " " & _
+                    Address.gvDataBaseName.Substring(x + 1, Address.gvDataBaseName.Length - x - 1)
+
+            Else
+                ' The backslash at Idx1 is replaced by spaces so the label can wrap there.
+                DBName.Text = Address.gvDataBaseName.Substring(0, Idx1) & "  " & _
+                    Address.gvDataBaseName.Substring(Idx1 + 1, Address.gvDataBaseName.Length - Idx1 - 1)
+            End If
+        Else
+            DBName.Text = Address.gvDataBaseName
+        End If
+        StreetTypes.Text = Address.gvStreetTypeList.Replace("#", " ")
+        NoRecords.Text = Address.intDBRecords
+        ' Setting Value raises ValueChanged, which writes the value back to Address. Values
+        ' outside Minimum and Maximum throw ArgumentOutOfRangeException.
+        Threshold.Value = Address.gvMinHits
+        MaxHits.Value = Address.gvMaxHits
+        Zoom.Value = Address.intZoomScale
+
+        If Address.gvDebug = True Then
+            ProgressMsg.Text = "On"
+        Else
+            ProgressMsg.Text = "Off"
+        End If
+    End Sub
+
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+        ' Ok button - exit the form.
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' Changes reach Address at once; closing the form never undoes them.
+    ''' </summary>
+    Private Sub Threshold_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Threshold.ValueChanged
+        Address.gvMinHits = Threshold.Value
+    End Sub
+
+    Private Sub MaxHits_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxHits.ValueChanged
+        Address.gvMaxHits = MaxHits.Value
+
+    End Sub
+
+    Private Sub Zoom_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Zoom.ValueChanged
+        Address.intZoomScale = Zoom.Value
+    End Sub
+
+End Class
