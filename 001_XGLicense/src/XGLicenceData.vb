@@ -26,8 +26,8 @@ Public Class XGLicenceData
     Private _expiryDate As Date
     Private _restrictedUse As Integer
     Private _trialPeriod As Integer
-    Private _errorType As ErrorTypes = ErrorTypes.NO_ERROR
-    Private _installerType As InstallerTypes = InstallerTypes.DEPRECATED
+    Private _errorType As ErrorTypes = ErrorTypes.None
+    Private _installerType As InstallerTypes = InstallerTypes.Original
     Private _flags As String
     Private _userName As String
     Private _daysLeft As Long
@@ -204,7 +204,7 @@ Public Class XGLicenceData
 
     Protected Friend Overridable Sub PopulateParameters()
         ClearParameters()
-        InstallerType = InstallerTypes.DEPRECATED
+        InstallerType = InstallerTypes.Original
         CreateEmptyParameters(1, 12)
     End Sub
 
@@ -290,17 +290,17 @@ Public Class XGLicenceData
 
     Private Function GetDescriptiveTextForCurrentError() As String
         Select Case _errorType
-            Case ErrorTypes.NO_ERROR : Return "No errors detected."
-            Case ErrorTypes.NO_MATCH : Return "The entered product key is invalid."
-            Case ErrorTypes.RESTRICTED_EXPIRED : Return "The trial period has expired."
-            Case ErrorTypes.PRODUCT_NAME_ERROR : Return "The product key is incorrect."
-            Case ErrorTypes.CONVERT_PASSWORD_ERROR : Return "The entered company name does not match the product key."
-            Case ErrorTypes.SERIAL_NO_ERROR : Return "The entered product key is not valid for thisproduct."
-            Case ErrorTypes.EXPIRED : Return "The entered product key has expired."
-            Case ErrorTypes.PRODUCT_NAME_BLANK : Return "Installer configuration error - the specified product name is blank. "
-            Case ErrorTypes.PRODUCT_NAME_UNKNOWN : Return "Installer configuration error - failed to retrieve product name from the product key."
-            Case ErrorTypes.PROFUVT_KEY_CONVERT_ERROR : Return "Installer configuration error - failed to convert profuvt key."
-            Case ErrorTypes.LABEL_ERROR : Return "Installer configuration error - convert algorithm is too long"
+            Case ErrorTypes.None : Return "No errors detected."
+            Case ErrorTypes.InvalidSerialNumber : Return "The entered product key is invalid."
+            Case ErrorTypes.TrialPeriodHasExpired : Return "The trial period has expired."
+            Case ErrorTypes.SerialNumberIsIncorrect : Return "The product key is incorrect."
+            Case ErrorTypes.SuppliedCompanyNameDoesNotMatchthatEmbeddedInSerialNumber : Return "The entered company name does not match the product key."
+            Case ErrorTypes.SerialNumberIsIncorrectForSuppliedProduct : Return "The entered product key is not valid for thisproduct."
+            Case ErrorTypes.SerialNumberHasExpired : Return "The entered product key has expired."
+            Case ErrorTypes.ExpectedSystemNameIsBlank : Return "Installer configuration error - the specified product name is blank. "
+            Case ErrorTypes.FailedToGetSystemNameFromId : Return "Installer configuration error - failed to retrieve product name from the product key."
+            Case ErrorTypes.FailedToConvertLicenceNumber : Return "Installer configuration error - failed to convert profuvt key."
+            Case ErrorTypes.ConvertAlgorithmIsTooLong : Return "Installer configuration error - convert algorithm is too long"
             Case Else : Return "Unknown error encountered"
         End Select
     End Function

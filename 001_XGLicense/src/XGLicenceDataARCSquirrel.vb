@@ -12,7 +12,7 @@ Public Class XGLicenceDataARCSquirrel
         ' Bound 1 gives slots 0 and 1; only slot 1, the seat count, is filled.
         ReDim Me.ParameterArray(1)
 
-        Me.InstallerType = XGCore.Enums.InstallerTypes.MSI
+        Me.InstallerType = XGCore.Enums.InstallerTypes.SingleKey
 
         CreateEmptyParameters(1, 1)
 

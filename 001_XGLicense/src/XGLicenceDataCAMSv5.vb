@@ -11,7 +11,7 @@ Public Class XGLicenceDataCAMSv5
 
         ' Bound 1 gives slots 0 and 1; slot 0 is never filled here.
         ReDim ParameterArray(1)
-        Me.InstallerType = XGCore.Enums.InstallerTypes.MSI
+        Me.InstallerType = XGCore.Enums.InstallerTypes.SingleKey
 
         Me.ParameterArray(1) = CreateUntitledParameter(1, "YES,NO")
 

@@ -10,7 +10,7 @@ Public Class XGLicenceDataCMSI
 
         ' Bound 12 gives slots 0 to 12; options 1 to 12 are set below.
         ReDim ParameterArray(12)
-        InstallerType = XGCore.Enums.InstallerTypes.Zip
+        InstallerType = XGCore.Enums.InstallerTypes.CmsiAms
 
         ' Unlike the other products, each option here carries a title as its first argument.
         Me.Parameters(1) = New XGLicenceParameter("Product", "CMSi,AMS,CMSi;AMS")

@@ -13,7 +13,7 @@ Public Class XGLicenceDataLibraryLink
         ' Only slot 1 is filled, and its option number matches that slot.
         ReDim Me.ParameterArray(1)
 
-        Me.InstallerType = XGCore.Enums.InstallerTypes.MSI
+        Me.InstallerType = XGCore.Enums.InstallerTypes.SingleKey
 
         Me.ParameterArray(1) = CreateUntitledParameter(1, "FULL,VIEWER")
 

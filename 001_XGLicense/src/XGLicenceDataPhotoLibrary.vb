@@ -10,7 +10,7 @@ Public Class XGLicenceDataPhotoLibrary
 
         ReDim ParameterArray(1)
 
-        Me.InstallerType = XGCore.Enums.InstallerTypes.MSI
+        Me.InstallerType = XGCore.Enums.InstallerTypes.SingleKey
         ' The option number passed must match its array slot, as elsewhere.
         Me.ParameterArray(1) = CreateUntitledParameter(1, "FULL,VIEWER")
 

@@ -11,7 +11,7 @@ Public Class XGLicenceDataSMS
 
         ' Bound 11 gives slots 0 to 11; options 1 to 11 are set below.
         ReDim ParameterArray(11)
-        InstallerType = XGCore.Enums.InstallerTypes.MSI
+        InstallerType = XGCore.Enums.InstallerTypes.SingleKey
 
         Me.ParameterArray(1) = CreateUntitledParameter(1, "SITE")
         Me.ParameterArray(2) = CreateUntitledParameter(2, "MAINT,SURVEY,MAINT;SURVEY")

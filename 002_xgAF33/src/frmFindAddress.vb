@@ -1,5 +1,5 @@
 Imports valdeRio.AFFunctions
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.IO
 
 Public Class frmFindAddress

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports valdeRio.AFFunctions
 Imports valdeRio.LicFunctions
 Imports valdeRio.INIFunctions

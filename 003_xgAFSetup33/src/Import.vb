@@ -224,7 +224,7 @@ Module Import
         Dim intRecordsAdded As Integer
         Dim intKeyField As Integer          'Number of Keyfield
         Dim intErrorsFoundCopy As Integer
-        Dim objCustDBTABLEReader As System.Data.OleDb.OleDbDataReader
+        Dim objCustDBTABLEReader As OleDb.OleDbDataReader
         Dim rs As DAO.Recordset
         Dim strSQLFields As String
         Dim strDBConnection As String
@@ -728,7 +728,7 @@ TryAddressClose:
         Dim finfo As System.IO.FileInfo
         Dim intCount As Integer
         Dim intFld As Integer
-        Dim objBS7666Reader As System.Data.OleDb.OleDbDataReader
+        Dim objBS7666Reader As OleDb.OleDbDataReader
         Dim rs As DAO.Recordset
         Dim strPath As String
         Dim strFile As String
@@ -1536,7 +1536,7 @@ FinallyClause2:
         Dim xmlPrmbLevel1 As String
         Dim nsmgr As XmlNamespaceManager
         Dim cmdEmptyAddrPt As OleDb.OleDbCommand
-        Dim dataReader As System.Data.OleDb.OleDbDataReader
+        Dim dataReader As OleDb.OleDbDataReader
         Dim rs As DAO.Recordset
 
         Dim strTempFld As String
@@ -2174,7 +2174,7 @@ TheNextLine:
         strUpdDates = strUpdDates & "WHERE Len([" & strFieldName & "]) = " & strDateFormat.Length
 
 
-        cmdUpdDates = New Data.OleDb.OleDbCommand(strUpdDates, dbCon)
+        cmdUpdDates = New OleDb.OleDbCommand(strUpdDates, dbCon)
 
         Try
             dbCon.Open()

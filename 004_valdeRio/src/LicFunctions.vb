@@ -42,7 +42,7 @@ Public Module LicFunctions
 
         ' A new registration skips the check of this machine and user.
         If Not newRegistration Then
-            If licState = LicenceState.XGLicensing_Unlicensed Then
+            If licState = LicenceState.Licensed Then
                 Dim macAddress As String = getMACAddress()
                 Dim compName As String = System.Environment.MachineName
                 Dim userAccount As String = UserDomainName & "\" & UserName

@@ -321,7 +321,7 @@ Public Class CustomActions
         If status Then
             'Does the number of characters in the Company name equal the hidden value?
             If licenceData.Company.Length <> licenceData.CompanyNameLengthCheck Then
-                licenceData.ErrorType = CInt(ErrorTypes.incorrect_company_name)
+                licenceData.ErrorType = CInt(ErrorTypes.SuppliedCompanyNameDoesNotMatchthatEmbeddedInSerialNumber)
                 Return False
             End If
 
@@ -333,16 +333,16 @@ Public Class CustomActions
                 ' it 35-48 = -13. Example: "AB C" sums 10+11-13+12 = 20, so the check letter is
                 ' "K". Lowercase letters would give different values, which is why callers
                 ' upper-case the name first.
-                licenceData.ErrorType = CInt(ErrorTypes.incorrect_company_name)
+                licenceData.ErrorType = CInt(ErrorTypes.SuppliedCompanyNameDoesNotMatchthatEmbeddedInSerialNumber)
                 Return False
             End If
 
             If licenceData.ExpiryDate > Date.Now Then
-                licenceData.ErrorType = CInt(ErrorTypes.expired_licence)
+                licenceData.ErrorType = CInt(ErrorTypes.SerialNumberHasExpired)
                 Return False
             End If
         Else
-            licenceData.ErrorType = CInt(ErrorTypes.incorrect_product_key)
+            licenceData.ErrorType = CInt(ErrorTypes.InvalidSerialNumber)
         End If
 
         Return status
@@ -366,7 +366,7 @@ Public Class CustomActions
         ' Without a stored company and key nothing can be checked, so the hash and install date
         ' are not read.
         If String.IsNullOrEmpty(lData.Company) OrElse String.IsNullOrEmpty(lData.SerialNo) Then
-            lData.ErrorType = CInt(ErrorTypes.registry_key_not_found)
+            lData.ErrorType = CInt(ErrorTypes.ProductIsNotInstalled)
             Return lData
         End If
 
@@ -381,11 +381,11 @@ Public Class CustomActions
         ' A missing or unparseable install date is reported as an expired licence, and so is a
         ' date in the future.
         If Not lData.InstallDate.HasValue Then
-            lData.ErrorType = CInt(ErrorTypes.expired_licence)
+            lData.ErrorType = CInt(ErrorTypes.SerialNumberHasExpired)
             Return lData
         End If
         If lData.InstallDate.Value > Date.Now() Then
-            lData.ErrorType = CInt(ErrorTypes.expired_licence)
+            lData.ErrorType = CInt(ErrorTypes.SerialNumberHasExpired)
             Return lData
         End If
 
@@ -1202,7 +1202,7 @@ Public Class CustomActions
         ' licence expired.
         licenceData.DaysLeft = DateDiff(DateInterval.Day, presentDate, licenceData.ExpiryDate)
         If licenceData.DaysLeft < 0 Then
-            licenceData.ErrorType = CInt(ErrorTypes.expired_licence)
+            licenceData.ErrorType = CInt(ErrorTypes.SerialNumberHasExpired)
             Return False
         End If
         Return True

@@ -214,21 +214,21 @@ Public Class XGValidation
 
         If blnRegistered Then
             If companyName.Length <> CompanyNameLengthCheck Then
-                _globalError = ErrorTypes.IncorrectCompanyName
+                _globalError = ErrorTypes.SuppliedCompanyNameDoesNotMatchthatEmbeddedInSerialNumber
                 Return False
             End If
 
             If GetCheckLetter(1, CompanyNameLengthCheck, companyName.Replace(" ", "#")) <> CompanyNameCharacterCheck Then
-                _globalError = ErrorTypes.IncorrectCompanyName
+                _globalError = ErrorTypes.SuppliedCompanyNameDoesNotMatchthatEmbeddedInSerialNumber
                 Return False
             End If
 
             If _expiryDate > Date.Now Then
-                _globalError = ErrorTypes.TrialExpired
+                _globalError = ErrorTypes.TrialPeriodHasExpired
                 Return False
             End If
         Else
-            _globalError = ErrorTypes.IncorrectCdKey
+            _globalError = ErrorTypes.InvalidSerialNumber
         End If
         Return blnRegistered
     End Function
