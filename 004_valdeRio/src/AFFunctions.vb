@@ -169,7 +169,8 @@ Public Module AFFunctions
             Call New OleDbCommand(sql, dbCon).ExecuteNonQuery()
             Return "Success"
         Catch ex As Exception
-            Return ex.GetHashCode & "-" & ex.Message
+            ' Callers split the result at its first "-", so the code carries no sign.
+            Return Math.Abs(ex.GetHashCode) & "-" & ex.Message
         Finally
             dbCon.Close()
         End Try
