@@ -1,39 +1,40 @@
 -- The empty Address Finder database (XG_ADD.mdb). The build turns this into the file with the
 -- sqlite3 shell; the Jet stand-in reads it as the Access database. VARCHAR(n) sizes are the
--- field sizes the programs read (DAO Field.Size); LOGICAL is Yes/No.
+-- field sizes the programs read (DAO Field.Size); LOGICAL is Yes/No. Text compares without
+-- regard to case (COLLATE NOCASE), as it does in Jet.
 
 CREATE TABLE AddressPoint (
   [Key] INTEGER PRIMARY KEY AUTOINCREMENT,
-  OSAPR VARCHAR(30),
-  DataType VARCHAR(50),
-  Department VARCHAR(100),
-  POBoxNum VARCHAR(10),
-  Organisation VARCHAR(100),
-  HouseNumber VARCHAR(50),
-  SubBuilding VARCHAR(120),
-  BuildingName VARCHAR(120),
-  Street VARCHAR(120),
-  DependentThoroughfare VARCHAR(80),
-  PostTown VARCHAR(50),
-  DependentLocality VARCHAR(50),
-  DoubleDependentLocality VARCHAR(50),
-  CountyName VARCHAR(50),
-  PostCode VARCHAR(10),
+  OSAPR VARCHAR(30) COLLATE NOCASE,
+  DataType VARCHAR(50) COLLATE NOCASE,
+  Department VARCHAR(100) COLLATE NOCASE,
+  POBoxNum VARCHAR(10) COLLATE NOCASE,
+  Organisation VARCHAR(100) COLLATE NOCASE,
+  HouseNumber VARCHAR(50) COLLATE NOCASE,
+  SubBuilding VARCHAR(120) COLLATE NOCASE,
+  BuildingName VARCHAR(120) COLLATE NOCASE,
+  Street VARCHAR(120) COLLATE NOCASE,
+  DependentThoroughfare VARCHAR(80) COLLATE NOCASE,
+  PostTown VARCHAR(50) COLLATE NOCASE,
+  DependentLocality VARCHAR(50) COLLATE NOCASE,
+  DoubleDependentLocality VARCHAR(50) COLLATE NOCASE,
+  CountyName VARCHAR(50) COLLATE NOCASE,
+  PostCode VARCHAR(10) COLLATE NOCASE,
   Easting DOUBLE,
   Northing DOUBLE,
-  AddressPO VARCHAR(30),
-  ChangeType VARCHAR(30),
-  ChangeDate VARCHAR(10),
-  RMVersion VARCHAR(10),
-  NLPGStatus VARCHAR(20),
+  AddressPO VARCHAR(30) COLLATE NOCASE,
+  ChangeType VARCHAR(30) COLLATE NOCASE,
+  ChangeDate VARCHAR(10) COLLATE NOCASE,
+  RMVersion VARCHAR(10) COLLATE NOCASE,
+  NLPGStatus VARCHAR(20) COLLATE NOCASE,
   Start_Easting DOUBLE,
   Start_Northing DOUBLE,
   End_Easting DOUBLE,
   End_Northing DOUBLE,
-  AllFields VARCHAR(255),
-  Display VARCHAR(255),
-  StreetNameInd VARCHAR(50),
-  StreetTypeInd VARCHAR(20)
+  AllFields VARCHAR(255) COLLATE NOCASE,
+  Display VARCHAR(255) COLLATE NOCASE,
+  StreetNameInd VARCHAR(50) COLLATE NOCASE,
+  StreetTypeInd VARCHAR(20) COLLATE NOCASE
 );
 CREATE INDEX [AddressPoint_PostCode] ON AddressPoint (PostCode) WHERE PostCode IS NOT NULL;
 CREATE INDEX [AddressPoint_StreetNameInd] ON AddressPoint (StreetNameInd);
@@ -42,28 +43,28 @@ CREATE INDEX [AddressPoint_DataType] ON AddressPoint (DataType);
 
 -- Imports land here first and are copied into AddressPoint by column name.
 CREATE TABLE EmptyAddressPoint (
-  OSAPR VARCHAR(30),
-  DataType VARCHAR(50),
-  Department VARCHAR(100),
-  POBoxNum VARCHAR(10),
-  Organisation VARCHAR(100),
-  HouseNumber VARCHAR(50),
-  SubBuilding VARCHAR(120),
-  BuildingName VARCHAR(120),
-  Street VARCHAR(120),
-  DependentThoroughfare VARCHAR(80),
-  PostTown VARCHAR(50),
-  DependentLocality VARCHAR(50),
-  DoubleDependentLocality VARCHAR(50),
-  CountyName VARCHAR(50),
-  PostCode VARCHAR(10),
+  OSAPR VARCHAR(30) COLLATE NOCASE,
+  DataType VARCHAR(50) COLLATE NOCASE,
+  Department VARCHAR(100) COLLATE NOCASE,
+  POBoxNum VARCHAR(10) COLLATE NOCASE,
+  Organisation VARCHAR(100) COLLATE NOCASE,
+  HouseNumber VARCHAR(50) COLLATE NOCASE,
+  SubBuilding VARCHAR(120) COLLATE NOCASE,
+  BuildingName VARCHAR(120) COLLATE NOCASE,
+  Street VARCHAR(120) COLLATE NOCASE,
+  DependentThoroughfare VARCHAR(80) COLLATE NOCASE,
+  PostTown VARCHAR(50) COLLATE NOCASE,
+  DependentLocality VARCHAR(50) COLLATE NOCASE,
+  DoubleDependentLocality VARCHAR(50) COLLATE NOCASE,
+  CountyName VARCHAR(50) COLLATE NOCASE,
+  PostCode VARCHAR(10) COLLATE NOCASE,
   Easting DOUBLE,
   Northing DOUBLE,
-  AddressPO VARCHAR(30),
-  ChangeType VARCHAR(30),
-  ChangeDate VARCHAR(10),
-  RMVersion VARCHAR(10),
-  NLPGStatus VARCHAR(20),
+  AddressPO VARCHAR(30) COLLATE NOCASE,
+  ChangeType VARCHAR(30) COLLATE NOCASE,
+  ChangeDate VARCHAR(10) COLLATE NOCASE,
+  RMVersion VARCHAR(10) COLLATE NOCASE,
+  NLPGStatus VARCHAR(20) COLLATE NOCASE,
   Start_Easting DOUBLE,
   Start_Northing DOUBLE,
   End_Easting DOUBLE,
@@ -73,12 +74,12 @@ CREATE TABLE EmptyAddressPoint (
 -- The word index: one row per word of each indexed field.
 CREATE TABLE AddressPointLUT (
   [Key] LONG,
-  [Text] VARCHAR(50)
+  [Text] VARCHAR(50) COLLATE NOCASE
 );
 CREATE INDEX [AddressPointLUT_Text] ON AddressPointLUT ([Text]);
 
 CREATE TABLE AddressTextFrequency (
-  [Text] VARCHAR(50),
+  [Text] VARCHAR(50) COLLATE NOCASE,
   [Number] LONG
 );
 CREATE INDEX [AddressTextFrequency_Text] ON AddressTextFrequency ([Text]);
@@ -87,12 +88,12 @@ CREATE INDEX [AddressTextFrequency_Text] ON AddressTextFrequency ([Text]);
 -- the Address Point NTF code that fills each field. Column order matters: the setup program adds
 -- its DATATYPE row by position.
 CREATE TABLE AddressFieldsToIndex (
-  Description VARCHAR(50),
-  FieldName VARCHAR(50),
+  Description VARCHAR(50) COLLATE NOCASE,
+  FieldName VARCHAR(50) COLLATE NOCASE,
   [Index] LOGICAL,
   OneWord LOGICAL,
   KeyField LOGICAL,
-  NTF VARCHAR(2)
+  NTF VARCHAR(2) COLLATE NOCASE
 );
 INSERT INTO AddressFieldsToIndex VALUES ('Address Point reference', 'OSAPR', 0, 0, 1, 'OA');
 INSERT INTO AddressFieldsToIndex VALUES ('Organisation', 'Organisation', 1, 0, 0, 'ON');
@@ -118,30 +119,30 @@ INSERT INTO AddressFieldsToIndex VALUES ('Northing', 'Northing', 0, 0, 0, 'Y');
 -- One row per custom data type: where its records come from and which fields map to what.
 -- Spatial fields 1/2 are the point, 3/4 the top left (Start_) and 5/6 the bottom right (End_).
 CREATE TABLE CustomDBsDefinition (
-  DataType VARCHAR(50) PRIMARY KEY NOT NULL,
-  DataText VARCHAR(255),
-  DataBaseLocation VARCHAR(255),
-  WebGeneralURL VARCHAR(255),
-  TableName VARCHAR(100),
-  SearchField1 VARCHAR(64),
-  SearchField2 VARCHAR(64),
-  SearchField3 VARCHAR(64),
-  SearchField4 VARCHAR(64),
-  SearchField5 VARCHAR(64),
-  SearchField6 VARCHAR(64),
+  DataType VARCHAR(50) COLLATE NOCASE PRIMARY KEY NOT NULL,
+  DataText VARCHAR(255) COLLATE NOCASE,
+  DataBaseLocation VARCHAR(255) COLLATE NOCASE,
+  WebGeneralURL VARCHAR(255) COLLATE NOCASE,
+  TableName VARCHAR(100) COLLATE NOCASE,
+  SearchField1 VARCHAR(64) COLLATE NOCASE,
+  SearchField2 VARCHAR(64) COLLATE NOCASE,
+  SearchField3 VARCHAR(64) COLLATE NOCASE,
+  SearchField4 VARCHAR(64) COLLATE NOCASE,
+  SearchField5 VARCHAR(64) COLLATE NOCASE,
+  SearchField6 VARCHAR(64) COLLATE NOCASE,
   KeyField1 LOGICAL,
   KeyField2 LOGICAL,
   KeyField3 LOGICAL,
   KeyField4 LOGICAL,
   KeyField5 LOGICAL,
   KeyField6 LOGICAL,
-  SpatialField1 VARCHAR(64),
-  SpatialField2 VARCHAR(64),
-  SpatialField3 VARCHAR(64),
-  SpatialField4 VARCHAR(64),
-  SpatialField5 VARCHAR(64),
-  SpatialField6 VARCHAR(64),
-  FeatureType VARCHAR(1)
+  SpatialField1 VARCHAR(64) COLLATE NOCASE,
+  SpatialField2 VARCHAR(64) COLLATE NOCASE,
+  SpatialField3 VARCHAR(64) COLLATE NOCASE,
+  SpatialField4 VARCHAR(64) COLLATE NOCASE,
+  SpatialField5 VARCHAR(64) COLLATE NOCASE,
+  SpatialField6 VARCHAR(64) COLLATE NOCASE,
+  FeatureType VARCHAR(1) COLLATE NOCASE
 );
 
 -- Saved query exported to dBASE IV for MapInfo: short field names, E and N in metres.

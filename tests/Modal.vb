@@ -24,6 +24,21 @@ Public Class Modal
         Return f.GetType().Name = "MessageBoxForm"
     End Function
 
+    ''' <summary>Clicks the button of a window whose text (without "&amp;") is the given one.</summary>
+    Public Shared Sub ClickButton(ByVal f As Form, ByVal text As String)
+        Dim b As Button = AllControls(f).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = text)
+        b.PerformClick()
+    End Sub
+
+    Public Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
+        Dim list As New List(Of Control)
+        For Each c As Control In parent.Controls
+            list.Add(c)
+            list.AddRange(AllControls(c))
+        Next
+        Return list
+    End Function
+
     ''' <summary>The text a message box shows.</summary>
     Public Shared Function MessageText(ByVal f As Form) As String
         Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)

@@ -175,7 +175,7 @@ Namespace Global.DAO
                 Case DataTypeEnum.dbCurrency : Return "CURRENCY"
                 Case DataTypeEnum.dbDecimal, DataTypeEnum.dbNumeric : Return "DECIMAL"
                 Case DataTypeEnum.dbBigInt : Return "BIGINT"
-                Case Else : Return "VARCHAR(" & size & ")"
+                Case Else : Return "VARCHAR(" & size & ") COLLATE NOCASE"
             End Select
         End Function
 

@@ -206,10 +206,22 @@ Namespace Global.Jet
             End If
 
             If first.IsWord("UPDATE") Then UnqualifySetTargets(tokens)
+            If first.IsWord("CREATE") Then CompareTextWithoutCase(tokens)
             ReplaceConcatenation(tokens)
             If first.IsWord("INSERT") AndAlso con IsNot Nothing Then ExpandInsertStar(tokens, con)
             Return Join(tokens)
         End Function
+
+        ''' <summary>Jet compares text without regard to case: text columns made here do the same.</summary>
+        Private Sub CompareTextWithoutCase(ByVal tokens As List(Of Token))
+            For i As Integer = tokens.Count - 1 To 0 Step -1
+                If tokens(i).IsWord("VARCHAR", "CHAR", "TEXT", "MEMO") AndAlso (i = 0 OrElse Not tokens(i - 1).IsSymbol(".")) Then
+                    Dim e As Integer = i
+                    If i + 3 < tokens.Count AndAlso tokens(i + 1).IsSymbol("(") Then e = i + 3
+                    tokens.Insert(e + 1, New Token(TokenKind.Word, "COLLATE NOCASE"))
+                End If
+            Next
+        End Sub
 
         Private Function HasJoin(ByVal tokens As List(Of Token)) As Boolean
             Dim f As Integer = tokens.FindIndex(Function(x) x.IsWord("FROM"))
