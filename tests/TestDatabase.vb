@@ -14,7 +14,8 @@ Public Module TestDatabase
 
     ''' <summary>Copies XG_ADD.mdb to a new file, connects dbCon to it and returns its path.</summary>
     Public Function Fresh() As String
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "xg_test_" & Guid.NewGuid().ToString("N") & ".mdb")
+        ' Written as the programs write paths (DirectoryPath & "\XG_ADD.mdb"); MONO_IOMAP maps it.
+        Dim path As String = IO.Path.GetTempPath().TrimEnd("/"c) & "\xg_test_" & Guid.NewGuid().ToString("N") & ".mdb"
         IO.File.Copy(IO.Path.Combine(BinFolder, "XG_ADD.mdb"), path)
         valdeRio.INIFunctions.setSysINILocation(IO.Path.Combine(BinFolder, "XG_ADD.INI"))
         Assert.True(valdeRio.AFFunctions.setDBConnection(path, ""))

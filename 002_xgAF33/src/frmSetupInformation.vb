@@ -3,6 +3,19 @@ Imports System.Math
 
 Public Class frmSetupInformation
 
+    Public Sub New()
+        ' Mono raises ValueChanged while InitializeComponent sets the designed values (the .NET
+        ' Framework holds it back until EndInit), which would overwrite the running values that
+        ' Load shows; they are kept across it.
+        Dim minHits As Integer = Address.gvMinHits
+        Dim maxHits As Integer = Address.gvMaxHits
+        Dim zoomScale As Integer = Address.intZoomScale
+        InitializeComponent()
+        Address.gvMinHits = minHits
+        Address.gvMaxHits = maxHits
+        Address.intZoomScale = zoomScale
+    End Sub
+
     Private Sub frmSetupInformation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Display the current Database name and no of records and
         ' the levels of fuzziness.
