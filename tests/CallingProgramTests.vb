@@ -90,3 +90,21 @@ Public Class CallingProgramTests
     End Sub
 
 End Class
+
+''' <summary>Address Finder called by Access (F6); the job ends its process, so it runs in a child.</summary>
+Public Class AccessTests
+
+    <Fact>
+    Public Sub AccessGetsTheChosenAddressOverDde()
+        Dim start As New ProcessStartInfo("mono", """" & GetType(AccessTests).Assembly.Location & """ access") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = TestDatabase.BinFolder}
+        Using child As Process = Process.Start(start)
+            Dim output As String = child.StandardOutput.ReadToEnd()
+            Assert.True(child.WaitForExit(60000))
+            Assert.Equal(0, child.ExitCode)
+            Assert.Equal({"before:", "chosen:OS1411##ADDRESS, 14, HIGH STREET, LONDON, SW1A 1AB##5300100##1800100##1##0##34,16711680,12"},
+                         output.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.TrimEnd(ChrW(13))))
+        End Using
+    End Sub
+
+End Class
