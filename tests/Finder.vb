@@ -53,12 +53,6 @@ Public Module Finder
     End Sub
 
     ''' <summary>Answers "This query may take a while - can you be more specific?" with No.</summary>
-    Public Function NotMoreSpecific(ByVal f As Form) As Boolean
-        If Modal.IsMessageBox(f) AndAlso Modal.MessageText(f).StartsWith("This query may take a while") Then
-            Modal.ClickButton(f, "No")
-            Return True
-        End If
-        Return False
-    End Function
+    Public ReadOnly NotMoreSpecific As Func(Of Form, Boolean) = Modal.Reply("This query may take a while", "No")
 
 End Module

@@ -37,7 +37,7 @@ Public Class FinderTests
         Dim form As frmFindAddress = Finder.Start()
         Address.gvMinHits = 2
 
-        Dim messages As List(Of String) = Finder.Search(form, "LONDON", "ALL DATATYPES", AddressOf Finder.NotMoreSpecific)
+        Dim messages As List(Of String) = Finder.Search(form, "LONDON", "ALL DATATYPES", Finder.NotMoreSpecific)
 
         Assert.Equal({"This query may take a while - can you be more specific?"}, messages)
         Assert.Equal({"ADDRESS, 12, HIGH STREET, LONDON, SW1A 1AA", "ADDRESS, 14, HIGH STREET, LONDON, SW1A 1AB"}, Finder.Results(form))

@@ -30,6 +30,31 @@ Public Class Modal
         b.PerformClick()
     End Sub
 
+    ''' <summary>An answer that picks the file (or files) in an open or save dialog.</summary>
+    Public Shared Function ChooseFile(ByVal path As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If f.GetType().Name <> "DialogForm" Then Return False
+                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = path
+                   Dim b As Button = AllControls(f).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Open" OrElse x.Text.Replace("&", "") = "Save")
+                   b.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>Answers each window with the first answer that takes it.</summary>
+    Public Shared Function Either(ByVal ParamArray answers As Func(Of Form, Boolean)()) As Func(Of Form, Boolean)
+        Return Function(f) answers.Any(Function(a) a(f))
+    End Function
+
+    ''' <summary>An answer that clicks a button of the message box whose text starts with the given one.</summary>
+    Public Shared Function Reply(ByVal startOfText As String, ByVal button As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If Not IsMessageBox(f) OrElse Not MessageText(f).StartsWith(startOfText) Then Return False
+                   ClickButton(f, button)
+                   Return True
+               End Function
+    End Function
+
     Public Shared Function AllControls(ByVal parent As Control) As IEnumerable(Of Control)
         Dim list As New List(Of Control)
         For Each c As Control In parent.Controls

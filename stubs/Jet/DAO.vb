@@ -537,7 +537,6 @@ Namespace Global.DAO
             Dim changed As List(Of Integer) = _dirty.OrderBy(Function(i) i).ToList()
             Dim values As Object() = changed.Select(Function(i) _buffer(i)).ToArray()
             Dim buffer As Object() = _buffer
-            _buffer = Nothing
             If _adding Then
                 If changed.Count = 0 Then
                     _db.Execute("INSERT INTO [" & _table & "] DEFAULT VALUES")
@@ -554,6 +553,8 @@ Namespace Global.DAO
                             values.Concat({buffer(0)}).ToArray())
                 _rows(_position) = buffer
             End If
+            ' A failed Update leaves the AddNew or Edit pending, as in DAO.
+            _buffer = Nothing
         End Sub
 
         ''' <summary>Deletes the current record; with an AddNew pending, the new record is dropped instead.</summary>
