@@ -2094,9 +2094,10 @@ TheNextLine:
         strUpdCoords = strUpdCoords & "End_Easting = (End_Easting * " & intCoordMultiplier & "), "
         strUpdCoords = strUpdCoords & "End_Northing = (End_Northing * " & intCoordMultiplier & ")"
         ' The centroid is set only where Start_Easting and Start_Northing are both present. Other
-        ' rows keep the Easting and Northing they already have.
-        strCentrdCoords = "UPDATE EmptyAddressPoint SET Easting = (((Start_Easting + End_Easting)/2) * " & intCoordMultiplier & "), "
-        strCentrdCoords = strCentrdCoords & "Northing = (((Start_Northing + End_Northing)/2) * " & intCoordMultiplier & ") "
+        ' rows keep the Easting and Northing they already have. It runs after the scaling, so the
+        ' start and end coordinates it averages are already multiplied.
+        strCentrdCoords = "UPDATE EmptyAddressPoint SET Easting = ((Start_Easting + End_Easting)/2), "
+        strCentrdCoords = strCentrdCoords & "Northing = ((Start_Northing + End_Northing)/2) "
         strCentrdCoords = strCentrdCoords & "WHERE " & _
                           "Start_Easting is not null and " & _
                           "Start_Northing is not null"

@@ -150,7 +150,8 @@ Namespace Global.Jet
         Private ReadOnly Keywords As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {
             "SELECT", "FROM", "WHERE", "AND", "OR", "NOT", "IN", "ON", "AS", "JOIN", "INNER", "LEFT", "RIGHT",
             "OUTER", "INTO", "VALUES", "SET", "UPDATE", "DELETE", "INSERT", "ORDER", "GROUP", "BY", "HAVING",
-            "IS", "NULL", "LIKE", "BETWEEN", "DISTINCT", "DISTINCTROW", "CREATE", "TABLE", "DROP", "ASC", "DESC"}
+            "IS", "NULL", "LIKE", "BETWEEN", "DISTINCT", "DISTINCTROW", "CREATE", "TABLE", "DROP", "ASC", "DESC",
+            "CASE", "WHEN", "THEN", "ELSE", "END"}
 
         Private Function IsKeyword(ByVal t As Token) As Boolean
             Return t.Kind = TokenKind.Word AndAlso Keywords.Contains(t.Value)
@@ -161,7 +162,7 @@ Namespace Global.Jet
 #Region "Translation"
 
         Private ReadOnly FunctionNames As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
-            {"IIf", "JET_IIF"}, {"Left", "JET_LEFT"}, {"Right", "JET_RIGHT"}, {"Mid", "JET_MID"}, {"Len", "JET_LEN"},
+            {"Left", "JET_LEFT"}, {"Right", "JET_RIGHT"}, {"Mid", "JET_MID"}, {"Len", "JET_LEN"},
             {"InStr", "JET_INSTR"}, {"CInt", "JET_CINT"}, {"Str", "JET_STR"}, {"Trim", "JET_TRIM"}, {"LTrim", "JET_LTRIM"},
             {"RTrim", "JET_RTRIM"}, {"UCase", "UPPER"}, {"LCase", "LOWER"}, {"Nz", "IFNULL"}}
 
@@ -190,6 +191,10 @@ Namespace Global.Jet
                 ElseIf t.IsWord("No", "False") AndAlso Not afterDot Then
                     t.Value = "0"
                     t.Kind = TokenKind.Number
+                ElseIf t.IsWord("ON") AndAlso ((i > 0 AndAlso tokens(i - 1).IsSymbol(",")) OrElse (i + 1 < tokens.Count AndAlso tokens(i + 1).IsSymbol(","))) Then
+                    ' A field named ON, in a list of fields (Address Point's Organisation Name).
+                    t.Value = "[ON]"
+                    t.Kind = TokenKind.Bracketed
                 ElseIf t.IsWord("Index", "Key", "Text", "Number") AndAlso Not nextIsParen Then
                     t.Value = "[" & t.Value & "]"
                     t.Kind = TokenKind.Bracketed
@@ -206,6 +211,7 @@ Namespace Global.Jet
             End If
 
             If first.IsWord("UPDATE") Then UnqualifySetTargets(tokens)
+            ReplaceIIf(tokens)
             If first.IsWord("CREATE") Then CompareTextWithoutCase(tokens)
             ReplaceConcatenation(tokens)
             If first.IsWord("INSERT") AndAlso con IsNot Nothing Then ExpandInsertStar(tokens, con)
@@ -221,6 +227,41 @@ Namespace Global.Jet
                     tokens.Insert(e + 1, New Token(TokenKind.Word, "COLLATE NOCASE"))
                 End If
             Next
+        End Sub
+
+        ''' <summary>
+        ''' IIf(c, a, b) becomes a CASE: in a Jet query IIf evaluates only the part it returns, so
+        ''' IIf(x = "", Null, CInt(x)) never converts the empty text.
+        ''' </summary>
+        Private Sub ReplaceIIf(ByVal tokens As List(Of Token))
+            Dim i As Integer = tokens.FindLastIndex(Function(x) x.IsWord("IIf"))
+            While i >= 0
+                If i + 1 < tokens.Count AndAlso tokens(i + 1).IsSymbol("(") Then
+                    Dim args As New List(Of List(Of Token)) From {New List(Of Token)}
+                    Dim depth As Integer = 0
+                    Dim j As Integer = i + 2
+                    While depth > 0 OrElse Not tokens(j).IsSymbol(")")
+                        If tokens(j).IsSymbol("(") Then depth += 1
+                        If tokens(j).IsSymbol(")") Then depth -= 1
+                        If depth = 0 AndAlso tokens(j).IsSymbol(",") Then
+                            args.Add(New List(Of Token))
+                        Else
+                            args(args.Count - 1).Add(tokens(j))
+                        End If
+                        j += 1
+                    End While
+                    Dim replacement As New List(Of Token) From {New Token(TokenKind.Symbol, "("), New Token(TokenKind.Word, "CASE"), New Token(TokenKind.Word, "WHEN"), New Token(TokenKind.Symbol, "(")}
+                    replacement.AddRange(args(0))
+                    replacement.AddRange({New Token(TokenKind.Symbol, ")"), New Token(TokenKind.Word, "THEN"), New Token(TokenKind.Symbol, "(")})
+                    replacement.AddRange(args(1))
+                    replacement.AddRange({New Token(TokenKind.Symbol, ")"), New Token(TokenKind.Word, "ELSE"), New Token(TokenKind.Symbol, "(")})
+                    replacement.AddRange(args(2))
+                    replacement.AddRange({New Token(TokenKind.Symbol, ")"), New Token(TokenKind.Word, "END"), New Token(TokenKind.Symbol, ")")})
+                    tokens.RemoveRange(i, j - i + 1)
+                    tokens.InsertRange(i, replacement)
+                End If
+                i = If(i = 0, -1, tokens.FindLastIndex(i - 1, Function(x) x.IsWord("IIf")))
+            End While
         End Sub
 
         Private Function HasJoin(ByVal tokens As List(Of Token)) As Boolean
@@ -435,16 +476,6 @@ Namespace Global.Jet
             Next
             If any Then Return sb.ToString()
             Return DBNull.Value
-        End Function
-    End Class
-
-    <SqliteFunction(Name:="JET_IIF", Arguments:=3, FuncType:=FunctionType.Scalar)>
-    Public Class JetIIf
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args As Object()) As Object
-            If IsNull(args(0)) Then Return args(2)
-            If TypeOf args(0) Is String Then Return If(CDbl(args(0)) <> 0, args(1), args(2))
-            Return If(Convert.ToDouble(args(0)) <> 0, args(1), args(2))
         End Function
     End Class
 
