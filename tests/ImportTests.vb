@@ -154,9 +154,9 @@ Public Class ImportTests
                       "40001|CHAPEL STORES||7||CHAPEL ROAD|WINCHESTER|HAMPSHIRE|SO23 8AA|4501000|1201000|1|2014-06-07|Approved|ADDRESS",
                       "40002||||THE FORGE|CHAPEL ROAD|WINCHESTER|HAMPSHIRE|SO23 8AB|4502000|1201500|6|2014-06-08|Provisional|ADDRESS"}, Addresses())
         Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM sqlite_master WHERE name LIKE 'tmpInput%'")))
-        Assert.Equal({"[Approved]  CHAPEL STORES, 7, CHAPEL ROAD, WINCHESTER, HAMPSHIRE, SO23 8AA"}, Found("7 CHAPEL"))
         Assert.Equal("1,3,6", valdeRio.INIFunctions.GetPrivateINIString("NLPG DTF", "LPILogStatus"))
         Assert.Equal("1,2,4", valdeRio.INIFunctions.GetPrivateINIString("NLPG DTF", "StreetState"))
+        Assert.Equal({"[Approved]  CHAPEL STORES, 7, CHAPEL ROAD, WINCHESTER, HAMPSHIRE, SO23 8AA"}, Found("7 CHAPEL"))
     End Sub
 
     <Fact>
