@@ -198,4 +198,55 @@ Public Class ImportTests
         Assert.Equal({"1000000001|RED LION||4||HIGH STREET|DORCHESTER||DT1 1AA|3690000|900000|0|12/04/2007||ADDRESS"}, Addresses())
     End Sub
 
+    <Fact>
+    Public Sub ImportsAddressPointNtf()
+        TestDatabase.Fresh()
+        Dim form As frmSetup = Setup.Start()
+        form.optAddPt.Checked = True
+        form.cboAP_Type.SelectedItem = "NTF"
+
+        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressPoint.ntf"))
+
+        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
+        Assert.Equal({"000000000000000077|||12||SOUTH STREET|DORCHESTER||DT1 1BB|3700000|910000|0|12/04/2007||ADDRESS"}, Addresses())
+        Assert.Equal({"12, SOUTH STREET, DORCHESTER, DT1 1BB"}, Found("12 SOUTH"))
+    End Sub
+
+    ''' <summary>Answers the GML step 1 dialog with the shipped definition file of that name.</summary>
+    Private Shared Function Definition(ByVal name As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   Dim dialog As frmSchema = TryCast(f, frmSchema)
+                   If dialog Is Nothing Then Return False
+                   dialog.txtXMLSchema.Text = IO.Path.Combine(TestDatabase.BinFolder, "Schemas", name)
+                   dialog.ActiveControl = dialog.cmdNext
+                   dialog.cmdNext.PerformClick()
+                   Return True
+               End Function
+    End Function
+
+    <Theory>
+    <InlineData("AddressBase Basic", "AddressBaseBasic", "10003|||9||ABBEY GREEN|BATH||BA1 1NW|3751005|1647005|1|03/02/2012||ADDRESS")>
+    <InlineData("AddressBase Plus", "AddressBaseBasic", "10003|||9||ABBEY GREEN|BATH||BA1 1NW|3751005|1647005|1|03/02/2012||ADDRESS")>
+    <InlineData("Address Layer", "AddressLayer", "1000002||||ROSE VILLA|CHURCH LANE|HONITON||EX14 1AA|3510005|1110005||07/06/2005||ADDRESS")>
+    <InlineData("Address Layer 2", "AddressLayer2", "1000003|||2||NEW STREET|HONITON||EX14 1BB|3520000|1120000||||ADDRESS")>
+    Public Sub ImportsGmlWithTheShippedDefinition(ByVal dataset As String, ByVal name As String, ByVal expected As String)
+        TestDatabase.Fresh()
+        Dim form As frmSetup = Setup.Start()
+        If dataset.StartsWith("AddressBase") Then
+            form.optAddBase.Checked = True
+            form.cboAB_Type.SelectedItem = dataset.Substring(12)
+            form.cboAB_FileType.SelectedItem = "GML"
+        ElseIf dataset = "Address Layer" Then
+            form.optAddLayer.Checked = True
+        Else
+            form.optAddLayer2.Checked = True
+            form.cboAL_Type.SelectedItem = "GML"
+        End If
+
+        Dim messages As List(Of String) = ImportCsv(form, Sample(name & ".gml"), Definition(name & ".xml"))
+
+        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
+        Assert.Equal({expected}, Addresses())
+    End Sub
+
 End Class

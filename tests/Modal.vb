@@ -34,7 +34,8 @@ Public Class Modal
     Public Shared Function ChooseFile(ByVal path As String) As Func(Of Form, Boolean)
         Return Function(f)
                    If f.GetType().Name <> "DialogForm" Then Return False
-                   AllControls(f).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = path
+                   ' The file name box is the second plain combo box, after the file type list.
+                   AllControls(f).Where(Function(c) c.GetType() = GetType(ComboBox)).ElementAt(1).Text = path
                    Dim b As Button = AllControls(f).OfType(Of Button)().First(Function(x) x.Text.Replace("&", "") = "Open" OrElse x.Text.Replace("&", "") = "Save")
                    b.PerformClick()
                    Return True

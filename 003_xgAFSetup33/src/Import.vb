@@ -1404,7 +1404,9 @@ FinallyClause:
                     setupFrm.statusText.Text = "Importing " & strDataset & " data ..."
                     enableProgBar(intRowsInDataTable)
 
-                    newSchema = PredefinedSchemas.getSchema(strDataset, -1)
+                    ' Only the filter, multiplier and date format are read here, and the definition file maps the
+                    ' fields, so the combined layout (0) serves the split formats (AddressBase Plus and Premium).
+                    newSchema = PredefinedSchemas.getSchema(strDataset, 0)
 
                     For intFile = 0 To intRowsInDataTable - 1
                         'Delete any data in the EmptyAddressPoint table if there is any.
