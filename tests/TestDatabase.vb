@@ -28,27 +28,22 @@ Public Module TestDatabase
 
     ''' <summary>Runs one statement of the test's own on dbCon, with ? parameters.</summary>
     Public Function Execute(ByVal sql As String, ByVal ParamArray values As Object()) As Integer
-        Dim cmd As New OleDbCommand(sql, valdeRio.AFFunctions.dbCon)
-        For Each v As Object In values
-            cmd.Parameters.AddWithValue("?", v)
-        Next
-        valdeRio.AFFunctions.dbCon.Open()
-        Try
-            Return cmd.ExecuteNonQuery()
-        Finally
-            valdeRio.AFFunctions.dbCon.Close()
-        End Try
+        Return Run(sql, values, Function(cmd) cmd.ExecuteNonQuery())
     End Function
 
     ''' <summary>The first value of the test's own query.</summary>
     Public Function Scalar(ByVal sql As String, ByVal ParamArray values As Object()) As Object
+        Return Run(sql, values, Function(cmd) cmd.ExecuteScalar())
+    End Function
+
+    Private Function Run(Of T)(ByVal sql As String, ByVal values As Object(), ByVal action As Func(Of OleDbCommand, T)) As T
         Dim cmd As New OleDbCommand(sql, valdeRio.AFFunctions.dbCon)
         For Each v As Object In values
             cmd.Parameters.AddWithValue("?", v)
         Next
         valdeRio.AFFunctions.dbCon.Open()
         Try
-            Return cmd.ExecuteScalar()
+            Return action(cmd)
         Finally
             valdeRio.AFFunctions.dbCon.Close()
         End Try

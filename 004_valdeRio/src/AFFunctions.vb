@@ -27,24 +27,24 @@ Public Module AFFunctions
     ''' </summary>
     Public Function setDBConnection(ByVal dbPath As String, ByVal extraConnOptions As String) As Boolean
 
-        Try
-            dbCon = New OleDbConnection(connectionString(dbPath, extraConnOptions))
-            dbCon.Open()
-            dbCon.Close()
-            Return True
-        Catch ex As Exception
-            Return False
-        End Try
+        dbCon = New OleDbConnection(connectionString(dbPath, extraConnOptions))
+        Return canOpen(dbCon)
 
     End Function
 
     ''' <summary>As setDBConnection, for dbCustomCon (a custom or BS7666 source database).</summary>
     Public Function setCustDBConnection(ByVal dbPath As String, ByVal extraConnOptions As String) As Boolean
 
+        dbCustomCon = New OleDbConnection(connectionString(dbPath, extraConnOptions))
+        Return canOpen(dbCustomCon)
+
+    End Function
+
+    Private Function canOpen(ByVal con As OleDbConnection) As Boolean
+
         Try
-            dbCustomCon = New OleDbConnection(connectionString(dbPath, extraConnOptions))
-            dbCustomCon.Open()
-            dbCustomCon.Close()
+            con.Open()
+            con.Close()
             Return True
         Catch ex As Exception
             Return False
