@@ -21,7 +21,7 @@ Public Module ChildProcess
 
         ' Access asks for Text3 until an address is there, then pokes an empty value to clear it.
         Dim access As New NDde.Client.DdeClient("XG_ADD", "AddressFrm")
-        access.Connect()
+        access.TryConnect()
         Console.WriteLine("before:" & access.Request("Text3", 1000))
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()

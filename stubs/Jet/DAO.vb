@@ -325,8 +325,6 @@ Namespace Global.DAO
 
         Public Property Name As String
         Public Property IgnoreNulls As Boolean
-        Public Property Unique As Boolean
-        Public Property Primary As Boolean
         Private _fields As New IndexFields
 
         Friend Sub New(ByVal indexName As String)
@@ -379,7 +377,7 @@ Namespace Global.DAO
 
         Public Sub Append(ByVal idx As Index)
             If idx.FieldNames.Count = 0 Then Throw New InvalidOperationException("No field defined--cannot append Index.")
-            Dim sql As String = "CREATE " & If(idx.Unique OrElse idx.Primary, "UNIQUE ", "") & "INDEX " & StoredName(idx.Name) & " ON [" & _table & "] (" &
+            Dim sql As String = "CREATE INDEX " & StoredName(idx.Name) & " ON [" & _table & "] (" &
                 String.Join(", ", idx.FieldNames.Select(Function(f) "[" & f & "]")) & ")"
             If idx.IgnoreNulls Then sql &= " WHERE " & String.Join(" AND ", idx.FieldNames.Select(Function(f) "[" & f & "] IS NOT NULL"))
             _db.Execute(sql)
@@ -460,12 +458,6 @@ Namespace Global.DAO
             End Get
         End Property
 
-        Public ReadOnly Property BOF As Boolean
-            Get
-                Return _position < 0 OrElse _rows.Count = 0
-            End Get
-        End Property
-
         Public Sub MoveFirst()
             If _rows.Count = 0 Then Throw New InvalidOperationException("No current record.")
             _position = 0
@@ -474,11 +466,6 @@ Namespace Global.DAO
         Public Sub MoveNext()
             If EOF Then Throw New InvalidOperationException("No current record.")
             _position += 1
-        End Sub
-
-        Public Sub MoveLast()
-            If _rows.Count = 0 Then Throw New InvalidOperationException("No current record.")
-            _position = _rows.Count - 1
         End Sub
 
         Friend Function GetValue(ByVal ordinal As Integer) As Object

@@ -20,16 +20,20 @@ Namespace Global.Jet
 
         ''' <summary>Opens a SQLite connection to a ".mdb" file with the Jet functions registered.</summary>
         Public Function OpenFile(ByVal path As String) As SqliteConnection
-            RegisterFunctions()
-            Dim file As String = LocalPath(path)
-            If Not IO.File.Exists(file) Then Throw New IOException("Could not find file '" & path & "'.")
-            Dim con As New SqliteConnection("Data Source=" & file & ";Version=3;Pooling=False;Default Timeout=30")
+            CheckFile(path)
+            Dim con As New SqliteConnection("Data Source=" & LocalPath(path) & ";Version=3;Pooling=False;Default Timeout=30")
             con.Open()
             Using cmd As New SqliteCommand("PRAGMA synchronous=OFF", con)
                 cmd.ExecuteNonQuery()
             End Using
             Return con
         End Function
+
+        ''' <summary>Jet opens only a database that exists (SQLite would make a new one); the Jet functions are registered first.</summary>
+        Friend Sub CheckFile(ByVal path As String)
+            RegisterFunctions()
+            If Not IO.File.Exists(LocalPath(path)) Then Throw New IOException("Could not find file '" & path & "'.")
+        End Sub
 
         Private _registered As Boolean
 

@@ -14,20 +14,11 @@ Namespace Global.OleDb
         Private ReadOnly _dataSource As String
 
         Public Sub New(ByVal connectionString As String)
-            Me.ConnectionString = connectionString
             Dim m As Match = Regex.Match(connectionString, "Data Source\s*=\s*([^;]*)", RegexOptions.IgnoreCase)
             If Not m.Success Then Throw New ArgumentException("The connection string names no Data Source.")
             _dataSource = Jet.LocalPath(m.Groups(1).Value.Trim())
             Inner = New SqliteConnection("Data Source=" & _dataSource & ";Version=3;Pooling=False;Default Timeout=30")
         End Sub
-
-        Public ReadOnly Property ConnectionString As String
-
-        Public ReadOnly Property DataSource As String
-            Get
-                Return _dataSource
-            End Get
-        End Property
 
         Public ReadOnly Property State As ConnectionState
             Get
@@ -37,7 +28,7 @@ Namespace Global.OleDb
 
         Public Sub Open()
             If Inner.State = ConnectionState.Open Then Throw New InvalidOperationException("The connection was not closed. The connection's current state is open.")
-            Jet.OpenFile(_dataSource).Dispose()
+            Jet.CheckFile(_dataSource)
             Inner.Open()
         End Sub
 
@@ -73,7 +64,6 @@ Namespace Global.OleDb
 
         Public Property CommandText As String
         Public Property Connection As OleDbConnection
-        Public Property CommandTimeout As Integer = 30
         Public ReadOnly Property Parameters As New OleDbParameterCollection
 
         Public Sub New()
@@ -98,7 +88,6 @@ Namespace Global.OleDb
         Friend Function Build() As SqliteCommand
             If _built IsNot Nothing Then Return _built
             Dim cmd As New SqliteCommand(Jet.Translate(CommandText, Connection.Inner), Connection.Inner)
-            cmd.CommandTimeout = CommandTimeout
             For Each p As OleDbParameter In Parameters
                 cmd.Parameters.Add(New SqliteParameter() With {.Value = If(p.Value, DBNull.Value)})
             Next

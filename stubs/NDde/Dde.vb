@@ -121,7 +121,7 @@ Namespace Global.NDde.Client
             _topic = topic
         End Sub
 
-        Public ReadOnly Property IsConnected As Boolean
+        Private ReadOnly Property IsConnected As Boolean
             Get
                 Return _server IsNot Nothing AndAlso _server.IsRegistered
             End Get
@@ -134,10 +134,6 @@ Namespace Global.NDde.Client
             _conversation = New Server.DdeConversation(_service, _topic)
             Return 0
         End Function
-
-        Public Sub Connect()
-            If TryConnect() <> 0 Then Throw New DdeException("The client failed to connect to " & _service & "|" & _topic & ".")
-        End Sub
 
         Public Sub Disconnect()
             If _server Is Nothing Then Throw New DdeException("The client is not connected.")
