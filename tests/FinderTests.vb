@@ -29,6 +29,14 @@ Public Class FinderTests
 
         Assert.Equal({"12, HIGH STREET, LONDON, SW1A 1AA"}, Finder.Results(form))
         Assert.Equal("Matches =1", form.statusMatches.Text)
+
+        ' Four and five index words join the word table four and five times.
+        Assert.Empty(Finder.Search(form, "14 high street", "ADDRESS"))
+        Assert.Equal({"14, HIGH STREET, LONDON, SW1A 1AB"}, Finder.Results(form))
+        Assert.Empty(Finder.Search(form, "14 high street london", "ADDRESS"))
+        Assert.Equal({"14, HIGH STREET, LONDON, SW1A 1AB"}, Finder.Results(form))
+        Assert.Equal({"Only the first 5 words you entered will be used."}, Finder.Search(form, "12 high street london sw1a1aa", "ADDRESS"))
+        Assert.Equal({"12, HIGH STREET, LONDON, SW1A 1AA"}, Finder.Results(form))
     End Sub
 
     <Fact>
