@@ -37,6 +37,12 @@ Public Class ImportTests
         Return Setup.Import(form, {Modal.Reply("Are you sure?", "Yes"), Modal.ChooseFile(file), Modal.Reply("1 data files selected for import.", "Yes")}.Concat(more).ToArray())
     End Function
 
+    ''' <summary>Imports the sample as a user does, checks that the import completed and returns the addresses then stored.</summary>
+    Private Shared Function Imported(ByVal form As frmSetup, ByVal sampleName As String, ByVal ParamArray more As Func(Of Form, Boolean)()) As String()
+        Assert.Matches("^Import and indexing completed at .*!$", ImportCsv(form, Sample(sampleName), more).Last())
+        Return Addresses()
+    End Function
+
     Private Shared Function Found(ByVal criteria As String) As List(Of String)
         Dim finder As xgAF3_3.frmFindAddress = Global.Finder.Start()
         Global.Finder.Search(finder, criteria, "ADDRESS", Global.Finder.NotMoreSpecific)
@@ -80,60 +86,31 @@ Public Class ImportTests
         Return Rows("SELECT OSAPR, Organisation, SubBuilding, HouseNumber, BuildingName, Street, PostTown, CountyName, PostCode, Easting, Northing, AddressPO, ChangeDate, NLPGStatus, DataType FROM AddressPoint ORDER BY [Key]").Rows.Cast(Of DataRow)().Select(Function(r) String.Join("|", Texts(r))).ToArray()
     End Function
 
-    <Fact>
-    Public Sub ImportsAddressBasePlusCsvInNlpgFormat()
+    <Theory>
+    <InlineData(False, "20001|ACME LTD|3A FLAT|10-12B||MARKET STREET|FROME|SOMERSET|BA11 1AA|3800001|1700002|1|2015-05-06||ADDRESS",
+                       "20002||||OLD MILL|MILL LANE|FROME|SOMERSET|BA11 2BB|3801000|1701000|2|2015-05-07||ADDRESS")>
+    <InlineData(True, "20001|ACME LIMITED|3A FLAT|10-12B||MARKET STREET|FROME||BA11 1AA|3800001|1700002|1|2015-05-06||ADDRESS")>
+    Public Sub ImportsAddressBasePlusCsvInEitherFormat(ByVal royalMail As Boolean, ByVal ParamArray expected As String())
         TestDatabase.Fresh()
         Dim form As frmSetup = Setup.Start()
         form.optAddBase.Checked = True
         form.cboAB_Type.SelectedItem = "Plus"
         form.cboAB_FileType.SelectedItem = "CSV"
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressBasePlus.csv"), Options(False))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"20001|ACME LTD|3A FLAT|10-12B||MARKET STREET|FROME|SOMERSET|BA11 1AA|3800001|1700002|1|2015-05-06||ADDRESS",
-                      "20002||||OLD MILL|MILL LANE|FROME|SOMERSET|BA11 2BB|3801000|1701000|2|2015-05-07||ADDRESS"}, Addresses())
+        Assert.Equal(expected, Imported(form, "AddressBasePlus.csv", Options(royalMail)))
     End Sub
 
-    <Fact>
-    Public Sub ImportsAddressBasePlusCsvInRoyalMailFormat()
-        TestDatabase.Fresh()
-        Dim form As frmSetup = Setup.Start()
-        form.optAddBase.Checked = True
-        form.cboAB_Type.SelectedItem = "Plus"
-        form.cboAB_FileType.SelectedItem = "CSV"
-
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressBasePlus.csv"), Options(True))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"20001|ACME LIMITED|3A FLAT|10-12B||MARKET STREET|FROME||BA11 1AA|3800001|1700002|1|2015-05-06||ADDRESS"}, Addresses())
-    End Sub
-
-    <Fact>
-    Public Sub ImportsAddressBasePremiumCsv()
+    <Theory>
+    <InlineData(False, " 500|||||MARKET STREET|FROME|SOMERSET||3801000|1700500|2|2012-01-01|Open|ADDRESS",
+                       "30001|ACME LTD|3A FLAT|10-12B||MARKET STREET|FROME|SOMERSET|BA11 1AA|3801005|1700505|1|2013-03-04|Approved|ADDRESS")>
+    <InlineData(True, "30001|ACME LIMITED|FLAT 3A|10||MARKET STREET|FROME||BA11 1AA||||2014-04-05||ADDRESS")>
+    Public Sub ImportsAddressBasePremiumCsvInEitherFormat(ByVal royalMail As Boolean, ByVal ParamArray expected As String())
         TestDatabase.Fresh()
         Dim form As frmSetup = Setup.Start()
         form.optAddBase.Checked = True
         form.cboAB_Type.SelectedItem = "Premium"
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressBasePremium.csv"), Options(False))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({" 500|||||MARKET STREET|FROME|SOMERSET||3801000|1700500|2|2012-01-01|Open|ADDRESS",
-                      "30001|ACME LTD|3A FLAT|10-12B||MARKET STREET|FROME|SOMERSET|BA11 1AA|3801005|1700505|1|2013-03-04|Approved|ADDRESS"}, Addresses())
-    End Sub
-
-    <Fact>
-    Public Sub ImportsAddressBasePremiumCsvInRoyalMailFormat()
-        TestDatabase.Fresh()
-        Dim form As frmSetup = Setup.Start()
-        form.optAddBase.Checked = True
-        form.cboAB_Type.SelectedItem = "Premium"
-
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressBasePremium.csv"), Options(True))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"30001|ACME LIMITED|FLAT 3A|10||MARKET STREET|FROME||BA11 1AA||||2014-04-05||ADDRESS"}, Addresses())
+        Assert.Equal(expected, Imported(form, "AddressBasePremium.csv", Options(royalMail)))
     End Sub
 
     <Fact>
@@ -143,16 +120,16 @@ Public Class ImportTests
         Dim form As frmSetup = Setup.Start(ini)
         form.optNLPG_DTF.Checked = True
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("NLPG73.csv"), Options(False, True, Sub(d)
-                                                                                                         d.chkState4.Checked = True
-                                                                                                         d.chkLS6.Checked = True
-                                                                                                     End Sub))
+        Dim chooseFilters As Action(Of frmImportOptions) = Sub(d)
+                                                               d.chkState4.Checked = True
+                                                               d.chkLS6.Checked = True
+                                                           End Sub
 
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
         Assert.Equal({" 600|||||CHAPEL ROAD|WINCHESTER|HAMPSHIRE||4502000|1201000|2|2011-02-03|Open|ADDRESS",
                       " 601|||||OLD ROAD|WINCHESTER|HAMPSHIRE||4510500|1210500|4|2011-02-03|Permanently Closed|ADDRESS",
                       "40001|CHAPEL STORES||7||CHAPEL ROAD|WINCHESTER|HAMPSHIRE|SO23 8AA|4501000|1201000|1|2014-06-07|Approved|ADDRESS",
-                      "40002||||THE FORGE|CHAPEL ROAD|WINCHESTER|HAMPSHIRE|SO23 8AB|4502000|1201500|6|2014-06-08|Provisional|ADDRESS"}, Addresses())
+                      "40002||||THE FORGE|CHAPEL ROAD|WINCHESTER|HAMPSHIRE|SO23 8AB|4502000|1201500|6|2014-06-08|Provisional|ADDRESS"},
+                     Imported(form, "NLPG73.csv", Options(False, True, chooseFilters)))
         Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM sqlite_master WHERE name LIKE 'tmpInput%'")))
         Assert.Equal("1,3,6", valdeRio.INIFunctions.GetPrivateINIString("NLPG DTF", "LPILogStatus"))
         Assert.Equal("1,2,4", valdeRio.INIFunctions.GetPrivateINIString("NLPG DTF", "StreetState"))
@@ -165,11 +142,8 @@ Public Class ImportTests
         Dim form As frmSetup = Setup.Start()
         form.optNLPG_DTF.Checked = True
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("NLPG63.csv"), Options(False))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
         Assert.Equal({" 700|||||STATION ROAD|ALTON|HAMPSHIRE||4701500|1390500||02/01/2009||ADDRESS",
-                      "50001||2|14A-16|STATION HOUSE|STATION ROAD|ALTON|HAMPSHIRE|GU34 1AA|4701000|1390500|1|04/03/2009|Approved|ADDRESS"}, Addresses())
+                      "50001||2|14A-16|STATION HOUSE|STATION ROAD|ALTON|HAMPSHIRE|GU34 1AA|4701000|1390500|1|04/03/2009|Approved|ADDRESS"}, Imported(form, "NLPG63.csv", Options(False)))
     End Sub
 
     <Fact>
@@ -179,10 +153,7 @@ Public Class ImportTests
         form.optAddLayer2.Checked = True
         form.cboAL_Type.SelectedItem = "CSV"
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressLayer2.csv"))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"AL2000000001|||21||BRIDGE STREET|CHESTER||CH1 1AA|3405005|3660005|1|2011-01-02||ADDRESS"}, Addresses())
+        Assert.Equal({"AL2000000001|||21||BRIDGE STREET|CHESTER||CH1 1AA|3405005|3660005|1|2011-01-02||ADDRESS"}, Imported(form, "AddressLayer2.csv"))
     End Sub
 
     <Fact>
@@ -192,10 +163,7 @@ Public Class ImportTests
         form.optAddPt.Checked = True
         form.cboAP_Type.SelectedItem = "CSV"
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressPoint.csv"))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"1000000001|RED LION||4||HIGH STREET|DORCHESTER||DT1 1AA|3690000|900000|0|12/04/2007||ADDRESS"}, Addresses())
+        Assert.Equal({"1000000001|RED LION||4||HIGH STREET|DORCHESTER||DT1 1AA|3690000|900000|0|12/04/2007||ADDRESS"}, Imported(form, "AddressPoint.csv"))
     End Sub
 
     <Fact>
@@ -205,10 +173,7 @@ Public Class ImportTests
         form.optAddPt.Checked = True
         form.cboAP_Type.SelectedItem = "NTF"
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample("AddressPoint.ntf"))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({"000000000000000077|||12||SOUTH STREET|DORCHESTER||DT1 1BB|3700000|910000|0|12/04/2007||ADDRESS"}, Addresses())
+        Assert.Equal({"000000000000000077|||12||SOUTH STREET|DORCHESTER||DT1 1BB|3700000|910000|0|12/04/2007||ADDRESS"}, Imported(form, "AddressPoint.ntf"))
         Assert.Equal({"12, SOUTH STREET, DORCHESTER, DT1 1BB"}, Found("12 SOUTH"))
     End Sub
 
@@ -243,10 +208,7 @@ Public Class ImportTests
             form.cboAL_Type.SelectedItem = "GML"
         End If
 
-        Dim messages As List(Of String) = ImportCsv(form, Sample(name & ".gml"), Definition(name & ".xml"))
-
-        Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
-        Assert.Equal({expected}, Addresses())
+        Assert.Equal({expected}, Imported(form, name & ".gml", Definition(name & ".xml")))
     End Sub
 
 End Class
