@@ -167,8 +167,7 @@ Namespace Global.Jet
 
         Private ReadOnly FunctionNames As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
             {"Left", "JET_LEFT"}, {"Right", "JET_RIGHT"}, {"Mid", "JET_MID"}, {"Len", "JET_LEN"},
-            {"InStr", "JET_INSTR"}, {"CInt", "JET_CINT"}, {"Str", "JET_STR"}, {"Trim", "JET_TRIM"}, {"LTrim", "JET_LTRIM"},
-            {"RTrim", "JET_RTRIM"}, {"UCase", "UPPER"}, {"LCase", "LOWER"}, {"Nz", "IFNULL"}}
+            {"InStr", "JET_INSTR"}, {"CInt", "JET_CINT"}, {"Str", "JET_STR"}, {"Trim", "JET_TRIM"}}
 
         ''' <summary>Jet SQL as the programs send it, turned into SQLite SQL.</summary>
         Public Function Translate(ByVal sql As String, Optional ByVal con As SqliteConnection = Nothing) As String
@@ -557,24 +556,6 @@ Namespace Global.Jet
         Public Overrides Function Invoke(ByVal args As Object()) As Object
             If IsNull(args(0)) Then Return DBNull.Value
             Return AsText(args(0)).Trim(" "c)
-        End Function
-    End Class
-
-    <SqliteFunction(Name:="JET_LTRIM", Arguments:=1, FuncType:=FunctionType.Scalar)>
-    Public Class JetLTrim
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args As Object()) As Object
-            If IsNull(args(0)) Then Return DBNull.Value
-            Return AsText(args(0)).TrimStart(" "c)
-        End Function
-    End Class
-
-    <SqliteFunction(Name:="JET_RTRIM", Arguments:=1, FuncType:=FunctionType.Scalar)>
-    Public Class JetRTrim
-        Inherits SqliteFunction
-        Public Overrides Function Invoke(ByVal args As Object()) As Object
-            If IsNull(args(0)) Then Return DBNull.Value
-            Return AsText(args(0)).TrimEnd(" "c)
         End Function
     End Class
 
