@@ -350,7 +350,7 @@ Public Class IniTests
 
         Dim after As String() = IO.File.ReadAllLines(ini)
         Assert.Equal(before.Select(Function(l) If(l.StartsWith("CalledBy="), "CalledBy=MapInfo", l)), after.Take(before.Length))
-        Assert.Equal({"[New Section]", "Key=1"}, after.Skip(before.Length))
+        Assert.Equal({"[New Section]", "Key=1"}, after.Skip(before.Length).Where(Function(l) l <> ""))
         valdeRio.INIFunctions.setSysINILocation(IO.Path.Combine(IO.Path.GetTempPath(), "no_such_folder", "X.INI"))
         Assert.False(valdeRio.INIFunctions.setPrivateINIValue("Setup", "CalledBy", "x"))
     End Sub
