@@ -66,11 +66,9 @@ Namespace Global.DAO
     Public Class Database
 
         Friend ReadOnly Connection As SqliteConnection
-        Public ReadOnly Property Name As String
         Public ReadOnly Property TableDefs As TableDefs
 
         Friend Sub New(ByVal path As String)
-            Name = path
             Connection = Jet.OpenFile(path)
             TableDefs = New TableDefs(Me)
         End Sub
@@ -141,13 +139,11 @@ Namespace Global.DAO
 
     Public Class TableDef
 
-        Private ReadOnly _db As Database
         Public ReadOnly Property Name As String
         Public ReadOnly Property Fields As Fields
         Public ReadOnly Property Indexes As Indexes
 
         Friend Sub New(ByVal db As Database, ByVal tableName As String)
-            _db = db
             Name = tableName
             Fields = New Fields(db, tableName)
             Indexes = New Indexes(db, tableName)

@@ -18,10 +18,8 @@ End Namespace
 Namespace Global.NDde.Server
 
     Public Class DdeConversation
-        Public ReadOnly Property Service As String
         Public ReadOnly Property Topic As String
-        Friend Sub New(ByVal serviceName As String, ByVal topicName As String)
-            Service = serviceName
+        Friend Sub New(ByVal topicName As String)
             Topic = topicName
         End Sub
     End Class
@@ -131,7 +129,7 @@ Namespace Global.NDde.Client
         Public Function TryConnect() As Integer
             _server = Server.DdeServer.Find(_service)
             If _server Is Nothing Then Return -1
-            _conversation = New Server.DdeConversation(_service, _topic)
+            _conversation = New Server.DdeConversation(_topic)
             Return 0
         End Function
 
