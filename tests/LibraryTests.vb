@@ -16,8 +16,8 @@ Public Class LicenceFileTests
         Return IO.Path.Combine(IO.Path.GetTempPath(), "lic_" & Guid.NewGuid().ToString("N") & ".lic")
     End Function
 
-    Private Shared Function LicenceXml() As XDocument
-        Return XDocument.Parse("<licence><product>ADDRESS FINDER</product><company>Some Company Ltd</company><serialno>" & MadeUpSerial & "</serialno><nolicences>2</nolicences></licence>")
+    Private Shared Function LicenceXml(Optional ByVal company As String = "Some Company Ltd") As XDocument
+        Return XDocument.Parse("<licence><product>ADDRESS FINDER</product><company>" & company & "</company><serialno>" & MadeUpSerial & "</serialno><nolicences>2</nolicences></licence>")
     End Function
 
     <Fact>
@@ -41,18 +41,28 @@ Public Class LicenceFileTests
 
     <Fact>
     Public Sub ValuesOfASerialThatDoesNotDecodeAreRefused()
+        Dim file As String = TempFile()
+
         Assert.Throws(Of Exceptions.XGException)(Sub() XGValidationXML.SetXMLValues("ADDRESS FINDER", "Some Company Ltd", MadeUpSerial))
+        Assert.Throws(Of Exceptions.XGException)(Sub() XGValidationXML.SetXMLValues("ADDRESS FINDER", "", MadeUpSerial))
         Assert.Throws(Of Exceptions.XGException)(Sub() XGValidationXML.ReadXMLValues(LicenceXml()))
+        Assert.Throws(Of Exceptions.XGException)(Sub() XGValidationXML.ReadXMLValues(LicenceXml("")))
         Assert.Throws(Of Exceptions.XGException)(Sub() XGValidationXML.ReadXMLValues(XDocument.Parse("<licences/>")))
+        Assert.Equal(XGValidationXML.LicenceState.CheckFailed, XGValidationXML.NewXMLRegistration(file, "ADDRESS FINDER", "", MadeUpSerial))
+        Assert.False(IO.File.Exists(file))
     End Sub
 
     <Fact>
     Public Sub ALicenceFileWithABadSerialFailsTheChecks()
         Dim file As String = TempFile()
+        Dim noCompany As String = TempFile()
         XGValidationXML.EncryptXMLFile(file, LicenceXml())
+        XGValidationXML.EncryptXMLFile(noCompany, LicenceXml(""))
         Dim data As XGLicenceData = Nothing
 
         Assert.Equal(XGValidationXML.LicenceState.CheckFailed, XGValidationXML.CheckXMLRegistration(file, data))
+        Assert.Equal(XGValidationXML.LicenceState.CheckFailed, XGValidationXML.CheckXMLRegistration(noCompany, data))
+        Assert.Equal(XGValidationXML.LicenceState.CheckFailed, XGValidationXML.MachineLicensed(noCompany, "00112233AABB", "PC1", "DOMAIN\user"))
         Assert.Equal(XGValidationXML.LicenceState.CheckFailed, XGValidationXML.MachineLicensed(file, "00112233AABB", "PC1", "DOMAIN\user"))
         Assert.Throws(Of ArgumentException)(Sub() XGValidationXML.MachineLicensed(file, "", "PC1", "DOMAIN\user"))
         Assert.DoesNotContain("licensedto", XGValidationXML.DecryptXMLFile(file).ToString())

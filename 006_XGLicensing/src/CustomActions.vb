@@ -417,7 +417,9 @@ Public Class CustomActions
 
             ' A blank key, product or company name returns an empty string, which
             ' CheckInstallerValues reports as an incorrect product key.
+            ' The Status tells the licence file functions that nothing was decoded.
             If Trim(licenceData.SerialNo) = String.Empty Or Trim(licenceData.Product) = String.Empty Or Trim(licenceData.Company) = String.Empty Then
+                licenceData.Status = "INCORRECT"
                 Return sReturn
             End If
 
