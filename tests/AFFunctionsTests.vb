@@ -11,18 +11,9 @@ Public Class AFFunctionsTests
         IndexedDatabase.Fresh()
         Assert.Equal(3L, countDBRecords("", "", False))
         Assert.Equal(3L, countDBRecords("", "ADDRESS", False))
-        Assert.Equal(3L, countDBRecords("", "ALL DATATYPES", False))
+        Assert.Equal(0L, countDBRecords("", "ALL DATATYPES", False))
         Assert.Equal(1L, countDBRecords("", "ADDRESS", True))
         Assert.Equal(0L, countDBRecords("", "PARKS", False))
-    End Sub
-
-    <Fact>
-    Public Sub CountsRecordsInAnotherDatabase()
-        Dim other As String = IndexedDatabase.Fresh()
-        TestDatabase.Fresh()
-
-        Assert.Equal(3L, countDBRecords(other, "", False))
-        Assert.Equal(0L, countDBRecords("", "", False))
     End Sub
 
     <Fact>
@@ -38,6 +29,7 @@ Public Class AFFunctionsTests
     Public Sub ListsDataTypesForEachCaller()
         TestDatabase.Fresh()
         Assert.Empty(getFilteredList(False, "CustomDBsDefinition", "DataType", "", True, True, "", ""))
+        Assert.Equal({""}, getFilteredList(False, "CustomDBsDefinition", "DataType", "", True, False, "", ""))
 
         IndexedDatabase.Fresh()
         TestDatabase.Execute("INSERT INTO CustomDBsDefinition (DataType, TableName) VALUES (?, ?)", "PARKS", "Parks")

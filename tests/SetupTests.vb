@@ -72,6 +72,10 @@ Public Class SetupTests
         TestDatabase.AddImported("PARKS", Nothing, "HYDE PARK", "LONDON", Nothing)
         Assert.True(xgAFSetup3_3.Import.copyTo("EmptyAddressPoint", "AddressPoint", "", "", "DataType = ""PARKS"""))
         Dim form As frmSetup = Setup.Start()
+        ' A source opened in the configuration form does not change where Delete counts.
+        form.cmdConfigCustom.PerformClick()
+        Call New Modal(Modal.ChooseFile(Setup.ParksDatabase())).Run(Sub() AddressSetup.customConfFrm.cmdCDBBrowse.PerformClick())
+        Call New Modal(Modal.Reply("There are unsaved changes", "No")).Run(Sub() AddressSetup.customConfFrm.cmdClose.PerformClick())
         form.optCustom.Checked = True
 
         form.cboCustomDB.SelectedItem = "PARKS"
@@ -90,6 +94,12 @@ Public Class SetupTests
         Assert.Equal("Data was deleted successfully.", New Modal(Modal.Reply("This will delete", "Yes")).Run(Sub() form.cmdDelete.PerformClick())(1))
         Assert.Equal("0", form.noDBRecords.Text)
         Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM AddressPointLUT")))
+
+        ' With no data and no definitions the list keeps its entry for all data.
+        Setup.Close()
+        TestDatabase.Fresh()
+        form = Setup.Start()
+        Assert.Equal({"There are no  records to delete."}, New Modal().Run(Sub() form.cmdDelete.PerformClick()))
     End Sub
 
     <Fact>

@@ -53,22 +53,17 @@ Public Module AFFunctions
     End Function
 
     ''' <summary>
-    ''' Counts AddressPoint records in the main database, or in the database at dbLocation when it
-    ''' is given: of one data type unless dataType is "" or ALL DATATYPES, and only street records
-    ''' (those with an end point) when streetsOnly is set. 0 when the table cannot be read.
+    ''' Counts AddressPoint records in the main database: of one data type unless dataType is "",
+    ''' and only street records (those with an end point) when streetsOnly is set. 0 when the table
+    ''' cannot be read. dbLocation is not used: every caller counts in the main database.
     ''' </summary>
     Public Function countDBRecords(ByVal dbLocation As String, ByVal dataType As String, ByVal streetsOnly As Boolean) As Long
 
         Dim con As OleDbConnection = dbCon
         Dim sql As String = "SELECT Count(*) FROM AddressPoint WHERE 1 = 1"
-        Dim cmd As OleDbCommand
+        Dim cmd As New OleDbCommand("", con)
 
-        If dbLocation.Trim <> "" Then
-            con = New OleDbConnection(connectionString(dbLocation, ""))
-        End If
-
-        cmd = New OleDbCommand("", con)
-        If dataType.Trim <> "" And dataType.Trim.ToUpper <> "ALL DATATYPES" Then
+        If dataType.Trim <> "" Then
             sql = sql & " AND DataType = ?"
             cmd.Parameters.AddWithValue("DataType", dataType.Trim)
         End If
@@ -118,8 +113,8 @@ Public Module AFFunctions
 
     ''' <summary>
     ''' The distinct values of table.field from the main database, for a combo box. With
-    ''' addBuiltIn the list starts with the entry for all data ("ALL DATATYPES" when allAsText,
-    ''' else "") and the built-in ADDRESS type when it has records.
+    ''' addBuiltIn the list starts with the entry for all data ("ALL DATATYPES" when allAsText and
+    ''' there are data types, else "") and the built-in ADDRESS type when it has records.
     ''' </summary>
     Public Function getFilteredList(ByVal useDistinct As Boolean, ByVal table As String, ByVal field As String, ByVal whereClause As String,
                                     ByVal addBuiltIn As Boolean, ByVal allAsText As Boolean, ByVal extra1 As String, ByVal extra2 As String) As Array
@@ -146,7 +141,7 @@ Public Module AFFunctions
             If countDBRecords("", "ADDRESS", False) > 0 And Not items.Contains("ADDRESS") Then
                 items.Insert(0, "ADDRESS")
             End If
-            If items.Count > 0 Then
+            If items.Count > 0 Or Not allAsText Then
                 items.Insert(0, If(allAsText, "ALL DATATYPES", ""))
             End If
         End If
