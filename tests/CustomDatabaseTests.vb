@@ -9,14 +9,6 @@ Public Class CustomDatabaseTests
         If xgAF3_3.Address.addressFrm IsNot Nothing AndAlso Not xgAF3_3.Address.addressFrm.IsDisposed Then xgAF3_3.Address.addressFrm.Dispose()
     End Sub
 
-    ''' <summary>Opens the configuration form and browses to the source database.</summary>
-    Private Shared Function Configure(ByVal form As frmSetup, ByVal source As String) As frmCustomConf
-        form.cmdConfigCustom.PerformClick()
-        Dim conf As frmCustomConf = AddressSetup.customConfFrm
-        Call New Modal(Modal.ChooseFile(source)).Run(Sub() conf.cmdCDBBrowse.PerformClick())
-        Return conf
-    End Function
-
     ''' <summary>Fills a definition of the Parks table: NAME and TOWN searched, PARK_ID the key, X and Y the point.</summary>
     Private Shared Sub DefineParks(ByVal conf As frmCustomConf, ByVal name As String)
         conf.cboCDBName.Text = name
@@ -37,7 +29,7 @@ Public Class CustomDatabaseTests
     Public Sub ConfiguresSavesLoadsOverwritesAndDeletesADefinition()
         TestDatabase.Fresh()
         Dim source As String = Setup.ParksDatabase()
-        Dim conf As frmCustomConf = Configure(Setup.Start(), source)
+        Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), source)
 
         Assert.Equal(source, conf.CDBLocation.Text)
         Assert.Equal({"Parks"}, conf.cboTableName.Items.Cast(Of String)())
@@ -73,7 +65,7 @@ Public Class CustomDatabaseTests
     <Fact>
     Public Sub RefusesDefinitionsThatCannotBeImported()
         TestDatabase.Fresh()
-        Dim conf As frmCustomConf = Configure(Setup.Start(), Setup.ParksDatabase())
+        Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
 
         DefineParks(conf, "Address")
         Assert.Equal({"ADDRESS is a reserved datatype name. Rename the data type definition name and re-save! Cannot save at this point."}, Save(conf))
@@ -100,7 +92,7 @@ Public Class CustomDatabaseTests
     <Fact>
     Public Sub ImportsACustomDatabaseThatTheFinderThenFinds()
         TestDatabase.Fresh()
-        Dim conf As frmCustomConf = Configure(Setup.Start(), Setup.ParksDatabase())
+        Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
         DefineParks(conf, "PARKS")
         Assert.Empty(Save(conf))
         Call New Modal().Run(Sub() conf.cmdClose.PerformClick())

@@ -25,6 +25,14 @@ Public Module Setup
         Return AddressSetup.setupFrm
     End Function
 
+    ''' <summary>Opens the configuration form and browses to the source database.</summary>
+    Public Function Configure(ByVal form As frmSetup, ByVal source As String) As frmCustomConf
+        form.cmdConfigCustom.PerformClick()
+        Dim conf As frmCustomConf = AddressSetup.customConfFrm
+        Call New Modal(Modal.ChooseFile(source)).Run(Sub() conf.cmdCDBBrowse.PerformClick())
+        Return conf
+    End Function
+
     ''' <summary>Presses Import with the given answers to the dialogs and prompts; returns the messages.</summary>
     Public Function Import(ByVal form As frmSetup, ByVal ParamArray answers As Func(Of Form, Boolean)()) As List(Of String)
         Return New Modal(Modal.Either(answers)).Run(Sub() form.cmdImport.PerformClick())

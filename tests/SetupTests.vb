@@ -73,9 +73,8 @@ Public Class SetupTests
         Assert.True(xgAFSetup3_3.Import.copyTo("EmptyAddressPoint", "AddressPoint", "", "", "DataType = ""PARKS"""))
         Dim form As frmSetup = Setup.Start()
         ' A source opened in the configuration form does not change where Delete counts.
-        form.cmdConfigCustom.PerformClick()
-        Call New Modal(Modal.ChooseFile(Setup.ParksDatabase())).Run(Sub() AddressSetup.customConfFrm.cmdCDBBrowse.PerformClick())
-        Call New Modal(Modal.Reply("There are unsaved changes", "No")).Run(Sub() AddressSetup.customConfFrm.cmdClose.PerformClick())
+        Dim conf As frmCustomConf = Setup.Configure(form, Setup.ParksDatabase())
+        Call New Modal(Modal.Reply("There are unsaved changes", "No")).Run(Sub() conf.cmdClose.PerformClick())
         form.optCustom.Checked = True
 
         form.cboCustomDB.SelectedItem = "PARKS"

@@ -59,9 +59,8 @@ Public Module AFFunctions
     ''' </summary>
     Public Function countDBRecords(ByVal dbLocation As String, ByVal dataType As String, ByVal streetsOnly As Boolean) As Long
 
-        Dim con As OleDbConnection = dbCon
         Dim sql As String = "SELECT Count(*) FROM AddressPoint WHERE 1 = 1"
-        Dim cmd As New OleDbCommand("", con)
+        Dim cmd As New OleDbCommand("", dbCon)
 
         If dataType.Trim <> "" Then
             sql = sql & " AND DataType = ?"
@@ -73,12 +72,12 @@ Public Module AFFunctions
         cmd.CommandText = sql
 
         Try
-            con.Open()
+            dbCon.Open()
             countDBRecords = CLng(cmd.ExecuteScalar())
         Catch ex As Exception
             countDBRecords = 0
         Finally
-            con.Close()
+            dbCon.Close()
         End Try
 
     End Function
