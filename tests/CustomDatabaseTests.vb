@@ -64,7 +64,7 @@ Public Class CustomDatabaseTests
 
     <Fact>
     Public Sub RefusesDefinitionsThatCannotBeImported()
-        TestDatabase.Fresh()
+        Dim path As String = TestDatabase.Fresh()
         Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
 
         DefineParks(conf, "Address")
@@ -87,11 +87,48 @@ Public Class CustomDatabaseTests
         conf.cboCDBName.Text = ""
         Assert.Equal({"The data type definition name has not been specified! Cannot save at this point."}, Save(conf))
         Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM CustomDBsDefinition")))
+
+        ' A save that the database refuses is reported.
+        Setup.RunSqlite(path, "CREATE TRIGGER RefuseDefinitions BEFORE INSERT ON CustomDBsDefinition BEGIN SELECT RAISE(ABORT, 'definitions are locked'); END")
+        Setup.Close()
+        conf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
+        DefineParks(conf, "PARKS")
+        Assert.Matches("^-?\d+ - (?s).*definitions are locked", Assert.Single(Save(conf)))
+        Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM CustomDBsDefinition")))
     End Sub
 
     <Fact>
     Public Sub ImportsACustomDatabaseThatTheFinderThenFinds()
         TestDatabase.Fresh()
+        Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
+        DefineParks(conf, "parks")
+        ' Closing with unsaved changes and answering Yes saves as Save does, under the name PARKS.
+        Assert.Equal({"There are unsaved changes. Do you want to save before closing the form?"},
+                     New Modal(Modal.Reply("There are unsaved changes", "Yes")).Run(Sub() conf.cmdClose.PerformClick()))
+        Dim form As frmSetup = AddressSetup.setupFrm
+        form.optCustom.Checked = True
+        form.cboCustomDB.SelectedItem = "PARKS"
+        form.chkIndex.Checked = True
+        Dim height As Integer = form.Height
+
+        Dim messages As List(Of String) = Setup.Import(form)
+
+        Assert.Single(messages)
+        Assert.Matches("^Import and indexing completed at .*! 2 records imported\.$", messages(0))
+        Assert.Equal("2", form.noDBRecords.Text)
+        Assert.Equal(height, form.Height)
+        Assert.Equal("PARKS8", TestDatabase.Scalar("SELECT OSAPR FROM AddressPoint WHERE Organisation = ?", "8"))
+        ' Coordinates are kept whole, then scaled by 10.
+        Assert.Equal(4330005.0, CDbl(TestDatabase.Scalar("SELECT Easting FROM AddressPoint WHERE Department = ?", "ROUNDHAY PARK")))
+
+        Dim finder As xgAF3_3.frmFindAddress = Global.Finder.Start()
+        Assert.Empty(Global.Finder.Search(finder, "ROUNDHAY", "PARKS"))
+        Assert.Equal({"7, ROUNDHAY PARK, LEEDS"}, Global.Finder.Results(finder))
+    End Sub
+
+    <Fact>
+    Public Sub CustomImportSkipsARecordItCannotStoreAndStopsWhenTheTableCannotBeRead()
+        Dim path As String = TestDatabase.Fresh()
         Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
         DefineParks(conf, "PARKS")
         Assert.Empty(Save(conf))
@@ -100,19 +137,15 @@ Public Class CustomDatabaseTests
         form.optCustom.Checked = True
         form.cboCustomDB.SelectedItem = "PARKS"
         form.chkIndex.Checked = True
+        ' HYDE PARK's key is already waiting to be copied, so its Update fails.
+        Setup.RunSqlite(path, "CREATE UNIQUE INDEX EmptyAddressPoint_OSAPR ON EmptyAddressPoint (OSAPR)")
+        TestDatabase.Execute("INSERT INTO EmptyAddressPoint (OSAPR, DataType, Department) VALUES (?, ?, ?)", "PARKS8", "PARKS", "WAITING")
 
-        Dim messages As List(Of String) = Setup.Import(form)
+        Assert.Matches("^Import and indexing completed at .*! 1 records imported\. 1 records skipped\.$", Assert.Single(Setup.Import(form)))
+        Assert.Equal({"ROUNDHAY PARK", "WAITING"}, {TestDatabase.Scalar("SELECT Department FROM AddressPoint WHERE OSAPR = ?", "PARKS7"), TestDatabase.Scalar("SELECT Department FROM AddressPoint WHERE OSAPR = ?", "PARKS8")})
 
-        Assert.Single(messages)
-        Assert.Matches("^Import and indexing completed at .*! 2 records imported\.$", messages(0))
-        Assert.Equal("2", form.noDBRecords.Text)
-        Assert.Equal("PARKS8", TestDatabase.Scalar("SELECT OSAPR FROM AddressPoint WHERE Organisation = ?", "8"))
-        ' Coordinates are cut to one character less than the field size (8 for a Double), then scaled by 10.
-        Assert.Equal(4330000.0, CDbl(TestDatabase.Scalar("SELECT Easting FROM AddressPoint WHERE Department = ?", "ROUNDHAY PARK")))
-
-        Dim finder As xgAF3_3.frmFindAddress = Global.Finder.Start()
-        Assert.Empty(Global.Finder.Search(finder, "ROUNDHAY", "PARKS"))
-        Assert.Equal({"7, ROUNDHAY PARK, LEEDS"}, Global.Finder.Results(finder))
+        TestDatabase.Execute("UPDATE CustomDBsDefinition SET TableName = ?", "Gone")
+        Assert.Matches("^-?\d+ - (?s).*Gone", Assert.Single(Setup.Import(form)))
     End Sub
 
     <Fact>
@@ -134,11 +167,13 @@ Public Class CustomDatabaseTests
         Dim form As frmSetup = Setup.Start()
         form.optMI_BS7666.Checked = True
         form.chkIndex.Checked = False
+        Dim height As Integer = form.Height
 
         Dim messages As List(Of String) = Setup.Import(form, Modal.Reply("Are you sure?", "Yes"), Modal.ChooseFile(source), Modal.Reply("Do you want to index", "Yes"))
 
         Assert.Matches("^Import and indexing completed at .*!$", messages.Last())
         Assert.Equal("2", form.noDBRecords.Text)
+        Assert.Equal(height, form.Height)
         Dim rows As New DataTable
         Dim cmd As New OleDb.OleDbCommand("SELECT OSAPR, SubBuilding, BuildingName, Street, PostTown, CountyName, PostCode, Easting, ChangeDate, DataType FROM AddressPoint ORDER BY [Key]", valdeRio.AFFunctions.dbCon)
         valdeRio.AFFunctions.dbCon.Open()

@@ -39,7 +39,7 @@ Public Class ImportTests
 
     ''' <summary>Imports the sample as a user does, checks that the import completed and returns the addresses then stored.</summary>
     Private Shared Function Imported(ByVal form As frmSetup, ByVal sampleName As String, ByVal ParamArray more As Func(Of Form, Boolean)()) As String()
-        Assert.Matches("^Import and indexing completed at .*!$", ImportCsv(form, Sample(sampleName), more).Last())
+        Assert.Matches("^Import and indexing completed at .*!$", ImportCsv(form, If(IO.Path.IsPathRooted(sampleName), sampleName, Sample(sampleName)), more).Last())
         Return Addresses()
     End Function
 
@@ -136,14 +136,19 @@ Public Class ImportTests
         Assert.Equal({"[Approved]  CHAPEL STORES, 7, CHAPEL ROAD, WINCHESTER, HAMPSHIRE, SO23 8AA"}, Found("7 CHAPEL"))
     End Sub
 
-    <Fact>
-    Public Sub ImportsNlpgDtf63()
+    <Theory>
+    <InlineData("6.3")>
+    <InlineData("6.3.1")>
+    Public Sub ImportsNlpgDtf63(ByVal version As String)
         TestDatabase.Fresh()
         Dim form As frmSetup = Setup.Start()
         form.optNLPG_DTF.Checked = True
+        ' A version other than 7.3 is read with the 6.3 layout.
+        Dim file As String = Sample("NLPG63.csv")
+        IO.File.WriteAllText(file, IO.File.ReadAllText(file).Replace("""6.3""", """" & version & """"))
 
         Assert.Equal({" 700|||||STATION ROAD|ALTON|HAMPSHIRE||4701500|1390500||02/01/2009||ADDRESS",
-                      "50001||2|14A-16|STATION HOUSE|STATION ROAD|ALTON|HAMPSHIRE|GU34 1AA|4701000|1390500|1|04/03/2009|Approved|ADDRESS"}, Imported(form, "NLPG63.csv", Options(False)))
+                      "50001||2|14A-16|STATION HOUSE|STATION ROAD|ALTON|HAMPSHIRE|GU34 1AA|4701000|1390500|1|04/03/2009|Approved|ADDRESS"}, Imported(form, file, Options(False)))
     End Sub
 
     <Fact>
@@ -209,6 +214,18 @@ Public Class ImportTests
         End If
 
         Assert.Equal({expected}, Imported(form, name & ".gml", Definition(name & ".xml")))
+    End Sub
+
+    <Fact>
+    Public Sub ImportsGmlWithADefinitionThatSplitsOneElementIntoTwoColumns()
+        TestDatabase.Fresh()
+        Dim form As frmSetup = Setup.Start()
+        form.optAddLayer.Checked = True
+        ' "Easting:Northing:,:" splits the text at "," into Easting and Northing, with no multiplier.
+        Dim splitting As String = IO.Path.Combine(IO.Path.GetTempPath(), "split_" & Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.WriteAllText(splitting, IO.File.ReadAllText(IO.Path.Combine(TestDatabase.BinFolder, "Schemas", "AddressLayer.xml")).Replace(">Coords<", ">Easting:Northing:,:<"))
+
+        Assert.Equal({"1000002||||ROSE VILLA|CHURCH LANE|HONITON||EX14 1AA|3510005|1110005||07/06/2005||ADDRESS"}, Imported(form, "AddressLayer.gml", Definition(splitting)))
     End Sub
 
 End Class

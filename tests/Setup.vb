@@ -46,7 +46,13 @@ Public Module Setup
     ''' <summary>A source database (a SQLite file, as the Jet stand-in reads it) made from SQL.</summary>
     Public Function SourceDatabase(ByVal ParamArray statements As String()) As String
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), "source_" & Guid.NewGuid().ToString("N") & ".mdb")
-        Using con As New SqliteConnection("Data Source=" & path & ";Version=3")
+        RunSqlite(path, statements)
+        Return path
+    End Function
+
+    ''' <summary>Runs SQLite statements on a database file, past the Jet SQL translation.</summary>
+    Public Sub RunSqlite(ByVal path As String, ByVal ParamArray statements As String())
+        Using con As New SqliteConnection("Data Source=" & path.Replace("\", "/") & ";Version=3")
             con.Open()
             For Each sql As String In statements
                 Using cmd As New SqliteCommand(sql, con)
@@ -54,8 +60,7 @@ Public Module Setup
                 End Using
             Next
         End Using
-        Return path
-    End Function
+    End Sub
 
     ''' <summary>A source of park records with a system table beside it.</summary>
     Public Function ParksDatabase() As String

@@ -55,6 +55,24 @@ Public Class SetupTests
     End Sub
 
     <Fact>
+    Public Sub IndexingCutsLongAddressTextAndEndsCleanlyWithNoFieldToIndex()
+        TestDatabase.Fresh()
+        Dim words As String = String.Join(" ", Enumerable.Repeat("GRANARY", 12))
+        TestDatabase.Execute("INSERT INTO AddressPoint (OSAPR, DataType, Organisation, Department, BuildingName, Street) VALUES (?, ?, ?, ?, ?, ?)", "OS1", "ADDRESS", words, words, words, "WHARF ROAD")
+        Dim form As frmSetup = Setup.Start()
+
+        Assert.Empty(New Modal().Run(Sub() AddressSetup.CreateAddressIndex()))
+        Assert.Equal(("ADDRESS, " & words & ", " & words & ", " & words).Substring(0, 255).Trim(), TestDatabase.Scalar("SELECT AllFields FROM AddressPoint"))
+        Assert.Equal((words & ", " & words & ", " & words).Substring(0, 255).Trim(), TestDatabase.Scalar("SELECT Display FROM AddressPoint"))
+
+        ' With no field flagged for indexing, nothing is indexed and the form and connection are released.
+        TestDatabase.Execute("UPDATE AddressFieldsToIndex SET [Index] = No")
+        Assert.Empty(New Modal().Run(Sub() AddressSetup.CreateAddressIndex()))
+        Assert.False(form.UseWaitCursor)
+        Assert.Equal(ConnectionState.Closed, valdeRio.AFFunctions.dbCon.State)
+    End Sub
+
+    <Fact>
     Public Sub IndexingAnEmptyDatabaseSaysSo()
         TestDatabase.Fresh()
         Dim form As frmSetup = Setup.Start()

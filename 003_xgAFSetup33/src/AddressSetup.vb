@@ -609,10 +609,11 @@ EndProc:
             dbCon.Close()
 
         Catch eErr As Exception
-            ' Errors are not reported; the connection is only closed if it is still open.
+            ' The error is shown; the connection is only closed if it is still open.
             If dbCon.State = ConnectionState.Open Then
                 dbCon.Close()
             End If
+            showError(eErr.GetHashCode & " - " & eErr.Message)
         End Try
     End Sub
 
@@ -746,8 +747,8 @@ EndProc:
             End Try
 
             Try
-                ' Only fields flagged Index = Yes are processed. If there are none, the routine
-                ' returns without indexing.
+                ' Only fields flagged Index = Yes are processed. If there are none, or the query
+                ' fails, the routine closes what it opened and ends without indexing.
                 cmdUpdate = New OleDbCommand("Select * From AddressFieldsToIndex Where Index = Yes", dbCon)
                 dbCon.Open()
                 Dim dr As OleDbDataReader = cmdUpdate.ExecuteReader()
@@ -766,13 +767,15 @@ EndProc:
                     drNew(5) = ""
                     dtAddressFields.Rows.InsertAt(drNew, 0)
                 Else
-                    Exit Sub
+                    dr.Close()
+                    dbCon.Close()
+                    GoTo xExit
                 End If
                 dr.Close()
                 dbCon.Close()
             Catch eErr As Exception
                 showError(eErr.GetHashCode & " - " & eErr.Message)
-                Exit Sub
+                GoTo xExit
             End Try
             z = dtAddressFields.Rows.Count
 
@@ -891,9 +894,9 @@ EndProc:
 
                 rsAddressPoint.Edit()
 
-                If strFullAddress.Length > intSize Then strFullAddress.Trim.Substring(0, intSize)
+                If strFullAddress.Length > intSize Then strFullAddress = strFullAddress.Trim.Substring(0, intSize)
                 rsAddressPoint.Fields("AllFields").Value = strFullAddress.Trim 'Extract any spaces at the start
-                If strLine.Length > intIndSize Then strLine.Trim.Substring(0, intIndSize)
+                If strLine.Length > intIndSize Then strLine = strLine.Trim.Substring(0, intIndSize)
                 rsAddressPoint.Fields("Display").Value = strLine.Trim
                 ' StreetNameInd and StreetTypeInd are written only when a street type was found;
                 ' otherwise the record keeps the values it already had.
@@ -986,8 +989,9 @@ EndProc:
             MessageBox.Show("No data to index.", "Address Finder Setup", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
-' Reached on success, after "No data to index", and by GoTo when a query fails. The Close is
-' wrapped because dbSource may already be closed or may never have been opened.
+' Reached on success, after "No data to index", and by GoTo when a query fails or no field is
+' flagged for indexing. The Close is wrapped because dbSource may already be closed or may never
+' have been opened.
 xExit:
         Try
             dbSource.Close()
@@ -1025,7 +1029,8 @@ xExit:
         mapInfoApp = CreateObject("MapInfo.Application")
         Application.DoEvents()
         lngStart = DateTime.Now.TimeOfDay.TotalSeconds
-        Do While Not (lngStart + 90 > DateTime.Now.TimeOfDay.TotalSeconds Or mapInfoApp.version > 300)
+        ' Waits up to 90 seconds for MapInfo to report its version.
+        Do Until lngStart + 90 < DateTime.Now.TimeOfDay.TotalSeconds Or mapInfoApp.version > 300
             Application.DoEvents()
         Loop
         setupFrm.UseWaitCursor = False

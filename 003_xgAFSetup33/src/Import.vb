@@ -163,7 +163,9 @@ Module Import
                 db.Close()
             Else
                 showError(ex.GetHashCode & "-" & ex.Message)
+                If Not db Is Nothing Then db.Close()
             End If
+            If Not objStreamReader Is Nothing Then objStreamReader.Close()
 
             loadCSVData = False
         End Try
@@ -365,6 +367,7 @@ Module Import
                                 dbCustomCon.Close()
                             Catch ex As Exception
                                 showError(ex.GetHashCode & " - " & ex.Message)
+                                GoTo EndImportCustomDB
                             End Try
 
                             Try 'Next write each custom record into the EmptyAddressPoint table
@@ -426,11 +429,11 @@ Module Import
                                             If blnSpatialField(intCustomField) Then
                                                 'write this data to records if not NULL value
                                                 If Not Convert.IsDBNull(row1(strSpatialField(intCustomField))) Then
-                                                    ' The text is cut to one character less than the
-                                                    ' target field's Size before it is converted. The
-                                                    ' parsed value is then multiplied by 10, so 12345.6
-                                                    ' is stored as 123456.
-                                                    If (row1(strSpatialField(intCustomField)).ToString().Trim().Length > rs.Fields(strSpatialFieldsName(intCustomField)).Size - 1) Then
+                                                    ' For a text target the text is cut to one character
+                                                    ' less than the field's Size; a number is kept whole.
+                                                    ' The parsed value is then multiplied by 10, so
+                                                    ' 12345.6 is stored as 123456.
+                                                    If rs.Fields(strSpatialFieldsName(intCustomField)).Type = DAO.DataTypeEnum.dbText AndAlso (row1(strSpatialField(intCustomField)).ToString().Trim().Length > rs.Fields(strSpatialFieldsName(intCustomField)).Size - 1) Then
                                                         row1(strSpatialField(intCustomField)) = row1(strSpatialField(intCustomField)).ToString().Trim().Substring(0, (rs.Fields(strSpatialFieldsName(intCustomField)).Size - 1))
                                                     End If
 
@@ -455,7 +458,7 @@ Module Import
                                             Try
                                                 rs.Update()
                                             Catch ex As Exception
-                                                rs.Delete()
+                                                rs.CancelUpdate()
                                                 intRecordsAdded -= 1
                                                 intErrorsFoundCopy += 1
                                             End Try
@@ -478,7 +481,7 @@ Module Import
                     End If
                 End If
 
-                disableProgBar()
+                If setupFrm.progBar.Visible Then disableProgBar()
 
                 'Copy the data to the AddressPoint table. Delete the empty table when done and index the data if the user has selected
                 'to do this.
@@ -810,6 +813,8 @@ TryAddressClose:
                     objBS7666Reader = objCustDBCon.ExecuteReader
                     If Not objBS7666Reader.HasRows Then
                         System.Windows.Forms.MessageBox.Show("There are no property records to import from " & strFile, "Address Finder Setup", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        objBS7666Reader.Close()
+                        dbCustomCon.Close()
                         Exit Sub
                     End If
                     dt.Load(objBS7666Reader)
@@ -921,6 +926,10 @@ TryAddressClose:
 
                 Catch ex As Exception
                     showError(ex.GetHashCode & " - " & ex.Message)
+                    Try
+                        db.Close()
+                    Catch ex1 As Exception
+                    End Try
                     GoTo CloseDatabase
                 End Try
 
@@ -1026,7 +1035,7 @@ TryAddressClose:
                     showError(strError)
                 Else
                     'Disable the progress bar
-                    disableProgBar()
+                    If setupFrm.progBar.Visible Then disableProgBar()
 
                     indexData(blnCreateIndexes)
 
@@ -1293,7 +1302,7 @@ FinallyClause2:
                 For intFile = 0 To intRowsInDataTable - 1
 
                     'TranslateNTF reads the NTF file and writes its records into the EmptyAddressPoint table.
-                    TranslateNTF(tbl.Rows(intFile).Item("FolderPath") & "\" & tbl.Rows(intFile).Item("FileName"), dtNTFFlds)
+                    If Not TranslateNTF(tbl.Rows(intFile).Item("FolderPath") & "\" & tbl.Rows(intFile).Item("FileName"), dtNTFFlds) Then GoTo FinallyClause
 
                     If Not updateDataType() Then GoTo FinallyClause
 
@@ -1698,9 +1707,9 @@ TheNextLine:
 
             fSymbPlusPosn = strDefinition.IndexOf(":")
             If fSymbPlusPosn <> -1 Then
-                schema(2, level2Counter) = strDefinition.Substring(0, fSymbPlusPosn - 1)
+                schema(2, level2Counter) = strDefinition.Substring(0, fSymbPlusPosn)
                 fSymbMinusPosn = strDefinition.IndexOf(":", fSymbPlusPosn + 1)
-                If fSymbMinusPosn = 0 Then
+                If fSymbMinusPosn = -1 Then
                     ' if only one char to check, it must be for data type, return an error
                     MessageBox.Show("Incorrect definition at " & schema(1, level2Counter) & " " & strDefinition)
                     Exit Sub
@@ -1708,13 +1717,13 @@ TheNextLine:
                 schema(3, level2Counter) = strDefinition.Substring(fSymbPlusPosn + 1, fSymbMinusPosn - fSymbPlusPosn - 1)
                 fSymbMultPosn = 0
                 fSymbMultPosn = strDefinition.IndexOf(":", fSymbMinusPosn + 1)
-                If fSymbMultPosn = 0 Then
+                If fSymbMultPosn = -1 Then
                     ' if only one char to check, it must be for data type, return an error
                     MessageBox.Show("Incorrect definition at " & schema(1, level2Counter) & " " & strDefinition)
                     Exit Sub
                 Else
                     schema(4, level2Counter) = strDefinition.Substring(fSymbMinusPosn + 1, fSymbMultPosn - fSymbMinusPosn - 1)
-                    schema(5, level2Counter) = strDefinition.Substring(fSymbMultPosn + 1, strDefinition.Length - fSymbMultPosn)
+                    schema(5, level2Counter) = strDefinition.Substring(fSymbMultPosn + 1, strDefinition.Length - fSymbMultPosn - 1)
                 End If
             End If
         Next level2Counter
@@ -1791,15 +1800,15 @@ TheNextLine:
                             ' target columns. Each part is multiplied by row 5 when a multiplier
                             ' is given.
                             fSymbPlusPosn = nodLevel1.InnerText.IndexOf(schema(4, level2Counter))
-                            If fSymbPlusPosn = 0 Then
-                                row1.Item(schema(2, level2Counter)).Value = nodLevel1.InnerText
+                            If fSymbPlusPosn = -1 Then
+                                row1.Item(schema(2, level2Counter)) = nodLevel1.InnerText
                             Else
                                 If schema(5, level2Counter) = "" Then
-                                    row1.Item(schema(2, level2Counter)).Value = nodLevel1.InnerText.Substring(0, fSymbPlusPosn - 1)
-                                    row1.Item(schema(3, level2Counter)).Value = nodLevel1.InnerText.Substring(fSymbPlusPosn + 1, nodLevel1.InnerText.Length - fSymbPlusPosn)
+                                    row1.Item(schema(2, level2Counter)) = nodLevel1.InnerText.Substring(0, fSymbPlusPosn)
+                                    row1.Item(schema(3, level2Counter)) = nodLevel1.InnerText.Substring(fSymbPlusPosn + 1, nodLevel1.InnerText.Length - fSymbPlusPosn - 1)
                                 Else
-                                    row1.Item(schema(2, level2Counter)).Value = CDbl(nodLevel1.InnerText.Substring(0, fSymbPlusPosn - 1)) * CDbl(schema(5, level2Counter))
-                                    row1.Item(schema(3, level2Counter)).Value = CDbl(nodLevel1.InnerText.Substring(fSymbPlusPosn + 1, nodLevel1.InnerText.Length - fSymbPlusPosn)) * CDbl(schema(5, level2Counter))
+                                    row1.Item(schema(2, level2Counter)) = CDbl(nodLevel1.InnerText.Substring(0, fSymbPlusPosn)) * CDbl(schema(5, level2Counter))
+                                    row1.Item(schema(3, level2Counter)) = CDbl(nodLevel1.InnerText.Substring(fSymbPlusPosn + 1, nodLevel1.InnerText.Length - fSymbPlusPosn - 1)) * CDbl(schema(5, level2Counter))
                                 End If
                             End If
                         End If
@@ -1901,9 +1910,9 @@ TheNextLine:
 
     ''' <summary>
     ''' Reads one NTF file and appends one EmptyAddressPoint record per "14" record. Errors are
-    ''' shown here and not returned to the caller.
+    ''' shown here, and False is returned so that the caller stops the import.
     ''' </summary>
-    Public Sub TranslateNTF(ByVal strNTFFile As String, ByVal dtFieldList As DataTable)
+    Public Function TranslateNTF(ByVal strNTFFile As String, ByVal dtFieldList As DataTable) As Boolean
         Dim teststr As String
         Dim db As DAO.Database
         Dim dBEng As DAO.DBEngine = New DAO.DBEngine
@@ -2043,6 +2052,8 @@ TheNextLine:
 
             rs.Close()
             db.Close()
+            reader.Close()
+            Return True
 
         Catch ex As Exception
             Try
@@ -2052,9 +2063,10 @@ TheNextLine:
             If Not reader Is Nothing Then reader.Close()
             MessageBox.Show(ex.GetHashCode & " - " & ex.Message, "Address Finder Setup")
             MessageBox.Show("An error has occurred during NTF translation - Import stopped - file " & strNTFFile & " may be incorrect format.", "Address Finder Setup")
+            Return False
         End Try
 
-    End Sub
+    End Function
 
     Public Function updateCoordinates(ByVal intCoordMultiplier As Integer) As Boolean
 

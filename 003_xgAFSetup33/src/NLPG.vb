@@ -28,6 +28,8 @@ Module NLPG
                 intNoSteps = 4
             Else
                 strDataset = "NLPG 6.3"
+                ' Any other version is read as 6.3, and the later steps name its schemas by it.
+                strNPLGVersion = "6.3"
                 recTypes = New Integer() {11, 21, 24}
                 intNoSteps = 3
             End If
@@ -132,11 +134,14 @@ Module NLPG
     Private Function checkNPLGVersion(ByVal strFileName As String) As String
         Dim objSR As New IO.StreamReader(strFileName)
         Dim strHeader() As String
-        strHeader = objSR.ReadLine().Split(","c)
         ' The version is the eighth comma-separated header field with its quotes stripped. A
-        ' header with fewer than eight fields throws here.
-        checkNPLGVersion = strHeader(7).Replace("""", "")
-        objSR.Close()
+        ' header with fewer than eight fields throws here, after the file is closed.
+        Try
+            strHeader = objSR.ReadLine().Split(","c)
+            checkNPLGVersion = strHeader(7).Replace("""", "")
+        Finally
+            objSR.Close()
+        End Try
     End Function
     Private Function createTempTables() As Boolean
         Dim gotTable As Boolean

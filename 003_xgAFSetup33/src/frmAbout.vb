@@ -42,6 +42,9 @@ Friend NotInheritable Class frmAbout
             ' Tell them the information is unavailable.
             MessageBox.Show("System Information Is Unavailable At This Time", "Address Finder Setup", _
                 MessageBoxButtons.OK)
+        Finally
+            ' Releases this handle only; the viewer keeps running.
+            SysInfoProcess.Dispose()
         End Try
     End Sub
 End Class

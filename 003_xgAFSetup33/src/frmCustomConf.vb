@@ -28,9 +28,10 @@ Public Class frmCustomConf
         If cmdSave.Enabled = True Then
 
             If MessageBox.Show("There are unsaved changes. Do you want to save before closing the form?", "Address Finder Setup", MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes Then
-                ' With no name, a Yes answer saves nothing and the form still closes.
+                ' A Yes answer saves as Save does, with its name normalisation and checks. With no
+                ' name, it saves nothing and the form still closes.
                 If cboCDBName.Text <> "" Then
-                    SaveCustomDBDefn(cboCDBName.Text, "CustomDBsDefinition", "DataType")
+                    cmdSave_Click(sender, e)
 
                 End If
             End If
@@ -122,6 +123,8 @@ Public Class frmCustomConf
 
         Dim strName As String
 
+        ' Clearing the name box or binding an empty list leaves no entry selected.
+        If cboCDBName.SelectedIndex = -1 Then Exit Sub
         ' Reads the entry by index so the definition loaded is the one stored under the list item,
         ' not any edited text.
         strName = CStr(cboCDBName.Items(cboCDBName.SelectedIndex))

@@ -114,7 +114,8 @@ Public Class frmImportOptions
 
         'Add string to sys file
         If chkDefault.Checked Then
-            valdeRio.INIFunctions.setPrivateINIValue("AddressBase", "Format", gvABFormat)
+            ' The format is saved only when it could be chosen, so an NLPG import keeps it.
+            If grpFormat.Enabled Then valdeRio.INIFunctions.setPrivateINIValue("AddressBase", "Format", gvABFormat)
             If _dataset <> "AddressBase Plus" Then
                 valdeRio.INIFunctions.setPrivateINIValue("NLPG DTF", "LPILogStatus", gvLogStatusList)
                 valdeRio.INIFunctions.setPrivateINIValue("NLPG DTF", "StreetState", gvStateList)

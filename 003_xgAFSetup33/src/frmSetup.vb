@@ -131,6 +131,11 @@ Public Class frmSetup
             cboCustomDB.DataSource = AddressList
 
         Catch excError As Exception
+            ' The database may be open still, or already closed.
+            Try
+                objDB.Close()
+            Catch ex As Exception
+            End Try
             ' Display error message
             XG_Error(gvDebug, excError.Message, excError.GetHashCode(), Me.ProductName, "Load", Me.Name)
         End Try

@@ -540,12 +540,14 @@ Namespace Global.DAO
             _buffer = Nothing
         End Sub
 
-        ''' <summary>Deletes the current record; with an AddNew pending, the new record is dropped instead.</summary>
+        ''' <summary>Drops a pending AddNew or Edit, as DAO does.</summary>
+        Public Sub CancelUpdate()
+            If _buffer Is Nothing Then Throw New InvalidOperationException("Update or CancelUpdate without AddNew or Edit.")
+            _buffer = Nothing
+        End Sub
+
+        ''' <summary>Deletes the current record, not one pending from AddNew.</summary>
         Public Sub Delete()
-            If _buffer IsNot Nothing AndAlso _adding Then
-                _buffer = Nothing
-                Return
-            End If
             If EOF OrElse _position < 0 Then Throw New InvalidOperationException("No current record.")
             _db.Execute("DELETE FROM [" & _table & "] WHERE rowid = ?", _rows(_position)(0))
             _rows.RemoveAt(_position)
