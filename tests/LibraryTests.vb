@@ -345,7 +345,7 @@ Public Class IniTests
         IO.File.WriteAllLines(schema, {"[Fields]", "Count=3", "Name=Street"})
         valdeRio.INIFunctions.readINIFile(schema, "SCHEMA")
         Assert.Equal("Street", valdeRio.INIFunctions.GetPrivateINIString("Fields", "Name", "SCHEMA"))
-        valdeRio.INIFunctions.readINIFile(schema, "SCHEMA")
+        ' One readINIFile serves any number of schema reads.
         Assert.Equal(3, valdeRio.INIFunctions.GetPrivateINIInt("Fields", "Count", "SCHEMA"))
     End Sub
 

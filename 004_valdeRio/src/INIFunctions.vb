@@ -14,8 +14,8 @@ Public Module INIFunctions
     Public Declare Ansi Function GetProfileInt Lib "kernel32" Alias "GetProfileIntA" ( _
     ByVal lpAppName As String, _
     ByVal lpKeyName As String, _
-    ByVal nDefault As Long _
-    ) As Long
+    ByVal nDefault As Integer _
+    ) As Integer
 
 
     Public Declare Ansi Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" ( _
@@ -23,14 +23,15 @@ Public Module INIFunctions
     ByVal lpKeyName As String, _
     ByVal lpDefault As String, _
     ByVal lpReturnedString As String, _
-    ByVal nSize As Long _
-    ) As Long
+    ByVal nSize As Integer _
+    ) As Integer
 
 
     Private Const MAX_SIZE As Integer = 255
     Private strSysINIFile As String
     Private sysINIReader As IniFileReader
     Private schemaReader As IniFileReader
+    Private strSchemaINIFile As String
     Private keyToFind As String
 
     Public Function GetINIInt(ByVal strGroup As String, _
@@ -69,9 +70,10 @@ Public Module INIFunctions
         Dim currentValues As List(Of IniFileValue)
         Dim strValue As IniFileValue
 
-        ' Any type other than "SYS" reuses schemaReader as readINIFile last set it. SYS opens the
-        ' file again on every call, so values saved since the last read are seen.
+        ' Any type other than "SYS" opens again the file that readINIFile last named, as SYS opens
+        ' its file on every call, so values saved since the last read are seen.
         If strType <> "SYS" Then
+            readINIFile(strSchemaINIFile, strType)
             currentReader = schemaReader
         Else
             readINIFile(strSysINIFile, strType)
@@ -106,6 +108,7 @@ Public Module INIFunctions
         Dim strValue As IniFileValue
 
         If strType <> "SYS" Then
+            readINIFile(strSchemaINIFile, strType)
             currentReader = schemaReader
         Else
             ' With inline comments off, a value is read in full rather than cut at a comment
@@ -146,6 +149,7 @@ Public Module INIFunctions
         If strType = "SYS" Then
             sysINIReader = New IniFileReader(strFile)
         Else
+            strSchemaINIFile = strFile
             schemaReader = New IniFileReader(strFile)
         End If
 

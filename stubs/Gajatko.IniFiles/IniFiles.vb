@@ -26,7 +26,7 @@ Namespace Global.Gajatko.IniFiles
 
     Public Class IniFileReader
 
-        Private ReadOnly _data As IniData
+        Private _data As IniData
         Private _section As String
 
         Public Sub New(ByVal path As String)
@@ -34,6 +34,7 @@ Namespace Global.Gajatko.IniFiles
         End Sub
 
         Public Sub GotoSection(ByVal name As String)
+            If _data Is Nothing Then Throw New ObjectDisposedException("IniFileReader")
             _section = name
         End Sub
 
@@ -49,7 +50,9 @@ Namespace Global.Gajatko.IniFiles
             Return values
         End Function
 
+        ''' <summary>A closed reader reads no more.</summary>
         Public Sub Close()
+            _data = Nothing
         End Sub
 
     End Class
