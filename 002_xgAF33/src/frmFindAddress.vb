@@ -211,6 +211,8 @@ Public Class frmFindAddress
         StreetQry = ""
         Ind = 0
         j = 0
+        ' The first search word kept for the Like conditions leads the query through the index.
+        j1 = 1
         HitCount = 999999
         'search each word
         For i = 1 To NumWords
@@ -721,7 +723,8 @@ exit_sub:
 
                     Catch ex As Exception
                         If dbCon.State = ConnectionState.Open Then dbCon.Close()
-
+                        If writer IsNot Nothing Then writer.Close()
+                        XG_Error(gvDebug, ex.Message, ex.GetHashCode, My.Application.Info.ProductName, "mnuSaveAs_Click", Me.Name)
                     End Try
 
                 End If

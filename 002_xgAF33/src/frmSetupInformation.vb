@@ -45,7 +45,7 @@ Public Class frmSetupInformation
                     x = Idx2
                 End While
                 DBName.Text = Address.gvDataBaseName.Substring(0, Idx1) & " " & _
-                    Address.gvDataBaseName.Substring(Idx1 + 1, x - Idx1) & " " & _
+                    Address.gvDataBaseName.Substring(Idx1 + 1, Math.Max(x - Idx1 - 1, 0)) & " " & _
                     Address.gvDataBaseName.Substring(x + 1, Address.gvDataBaseName.Length - x - 1)
 
             Else
