@@ -325,8 +325,8 @@ Public Class XGPluginLoader
 
         For Each keyvaluepair In _interfaces
             ' GetInterfaces lists every implemented interface, inherited ones included. Interfaces
-            ' and abstract classes that extend T match too, but creating them fails and the empty
-            ' Catch leaves them out.
+            ' and abstract classes that extend T match too, but creating them fails and the Catch
+            ' logs the failure and leaves them out.
             If keyvaluepair.Value.Contains(GetType(T)) Then
                 If _instances.ContainsKey(keyvaluepair.Key) Then
                     returnlist.Add(_instances(keyvaluepair.Key))
@@ -338,8 +338,8 @@ Public Class XGPluginLoader
                         instance = Activator.CreateInstance(keyvaluepair.Key)
                         _instances.Add(keyvaluepair.Key, instance)
                         returnlist.Add(instance)
-                    Catch
-
+                    Catch ex As Exception
+                        _logger.ErrorException(String.Format("Unable to create the plugin '{0}'.", keyvaluepair.Key.FullName), ex)
                     End Try
                 End If
             End If
