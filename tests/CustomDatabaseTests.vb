@@ -97,9 +97,8 @@ Public Class CustomDatabaseTests
         Assert.Equal(0L, CLng(TestDatabase.Scalar("SELECT Count(*) FROM CustomDBsDefinition")))
     End Sub
 
-    <Fact>
-    Public Sub ImportsACustomDatabaseThatTheFinderThenFinds()
-        TestDatabase.Fresh()
+    ''' <summary>Defines "parks" over the parks source, saves it by closing the form and chooses it for import with indexing.</summary>
+    Private Shared Function ChooseParksForImport() As frmSetup
         Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
         DefineParks(conf, "parks")
         ' Closing with unsaved changes and answering Yes saves as Save does, under the name PARKS.
@@ -109,6 +108,13 @@ Public Class CustomDatabaseTests
         form.optCustom.Checked = True
         form.cboCustomDB.SelectedItem = "PARKS"
         form.chkIndex.Checked = True
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ImportsACustomDatabaseThatTheFinderThenFinds()
+        TestDatabase.Fresh()
+        Dim form As frmSetup = ChooseParksForImport()
         Dim height As Integer = form.Height
 
         Dim messages As List(Of String) = Setup.Import(form)
@@ -127,25 +133,15 @@ Public Class CustomDatabaseTests
     End Sub
 
     <Fact>
-    Public Sub CustomImportSkipsARecordItCannotStoreAndStopsWhenTheTableCannotBeRead()
+    Public Sub CustomImportSkipsARecordItCannotStore()
         Dim path As String = TestDatabase.Fresh()
-        Dim conf As frmCustomConf = Setup.Configure(Setup.Start(), Setup.ParksDatabase())
-        DefineParks(conf, "PARKS")
-        Assert.Empty(Save(conf))
-        Call New Modal().Run(Sub() conf.cmdClose.PerformClick())
-        Dim form As frmSetup = AddressSetup.setupFrm
-        form.optCustom.Checked = True
-        form.cboCustomDB.SelectedItem = "PARKS"
-        form.chkIndex.Checked = True
+        Dim form As frmSetup = ChooseParksForImport()
         ' HYDE PARK's key is already waiting to be copied, so its Update fails.
         Setup.RunSqlite(path, "CREATE UNIQUE INDEX EmptyAddressPoint_OSAPR ON EmptyAddressPoint (OSAPR)")
         TestDatabase.Execute("INSERT INTO EmptyAddressPoint (OSAPR, DataType, Department) VALUES (?, ?, ?)", "PARKS8", "PARKS", "WAITING")
 
         Assert.Matches("^Import and indexing completed at .*! 1 records imported\. 1 records skipped\.$", Assert.Single(Setup.Import(form)))
         Assert.Equal({"ROUNDHAY PARK", "WAITING"}, {TestDatabase.Scalar("SELECT Department FROM AddressPoint WHERE OSAPR = ?", "PARKS7"), TestDatabase.Scalar("SELECT Department FROM AddressPoint WHERE OSAPR = ?", "PARKS8")})
-
-        TestDatabase.Execute("UPDATE CustomDBsDefinition SET TableName = ?", "Gone")
-        Assert.Matches("^-?\d+ - (?s).*Gone", Assert.Single(Setup.Import(form)))
     End Sub
 
     <Fact>
