@@ -48,7 +48,7 @@ End Class
 ''' <remarks></remarks>
 Public Class XGException
     Inherits ApplicationException
-    Public Sub New(p1 As String)
+    Public Sub New(message As String)
     End Sub
 
 End Class
