@@ -1,5 +1,3 @@
-Imports System.Runtime.InteropServices.Marshal
-Imports XGCore
 Imports XGCore.Enums
 Imports System.Security.Cryptography
 
@@ -228,7 +226,7 @@ Public Class XGLicenceData
 
         Try
             For index = 1 To 26
-                ProductName(1, index) = Chr(index + 64)
+                _productName(1, index) = Chr(index + 64)
             Next
 
             For index = 0 To 9

@@ -20,11 +20,10 @@ Public Class XGLicenceParameter
     Public Sub New(ByVal title As String, ByVal valuesCSV As String)
         Me.New(title)
 
-        Dim csv = valuesCSV
-        Dim csvValues() As String = csv.Split(New [String]() {",".ToString()}, StringSplitOptions.RemoveEmptyEntries)
+        Dim csvValues() As String = valuesCSV.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)
 
         For Each v In csvValues
-            Values.AddRange(New [String]() {v})
+            Values.Add(v)
         Next
     End Sub
 
