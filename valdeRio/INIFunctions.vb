@@ -1,9 +1,6 @@
 Option Explicit On
 
-Imports System.Runtime.InteropServices
-Imports System.Windows.Forms
 Imports Gajatko.IniFiles
-Imports System.Drawing.SystemIcons
 
 ''' <summary>
 ''' Shared state for all callers. Call setSysINILocation before any SYS read or write, and call
@@ -37,26 +34,24 @@ Public Module INIFunctions
     Public Function GetINIInt(ByVal strGroup As String, _
     ByVal strItem As String) As Integer
 
-        Dim res As Integer
         ' Reads win.ini through the API. 999 comes back when the key is absent.
-        res = GetProfileInt(strGroup, strItem, 999)
-        Return res
+        Return GetProfileInt(strGroup, strItem, 999)
 
     End Function
 
     Public Function GetINIString(ByVal strGroup As String, _
     ByVal strItem As String) As String
 
-        Dim strTemp As String
-        Dim longTemp As Long
+        Dim buffer As String
+        Dim copied As Integer
         ' The API fills a buffer of 255 null characters and returns how many characters it copied,
         ' not counting the terminator. Cutting to that count drops the unused nulls.
-        strTemp = New String(Convert.ToChar(0), MAX_SIZE)
-        longTemp = GetProfileString(strGroup, strItem, "", _
-            strTemp, MAX_SIZE)
+        buffer = New String(ControlChars.NullChar, MAX_SIZE)
+        copied = GetProfileString(strGroup, strItem, "", _
+            buffer, MAX_SIZE)
 
-        If longTemp <= 255 Then
-            Return strTemp.Substring(0, CInt(longTemp)) 'remove extra blanks
+        If copied <= MAX_SIZE Then
+            Return buffer.Substring(0, copied) 'remove extra blanks
         Else
             Return ""
         End If
@@ -68,7 +63,7 @@ Public Module INIFunctions
 
         Dim currentReader As IniFileReader
         Dim currentValues As List(Of IniFileValue)
-        Dim strValue As IniFileValue
+        Dim iniValue As IniFileValue
 
         ' Any type other than "SYS" opens again the file that readINIFile last named, as SYS opens
         ' its file on every call, so values saved since the last read are seen.
@@ -87,12 +82,12 @@ Public Module INIFunctions
 
         ' Find accepts only a predicate, so the key reaches iniKey through this module field.
         keyToFind = strItem
-        strValue = currentValues.Find(AddressOf iniKey)
+        iniValue = currentValues.Find(AddressOf iniKey)
 
-        If Not strValue Is Nothing Then
+        If Not iniValue Is Nothing Then
             ' The value is text converted to Integer implicitly, so a non-numeric entry throws
             ' here.
-            Return strValue.Value
+            Return iniValue.Value
         Else
             ' -1 marks a missing key here, unlike the 999 from GetINIInt.
             Return -1
@@ -105,7 +100,7 @@ Public Module INIFunctions
 
         Dim currentReader As IniFileReader
         Dim currentValues As List(Of IniFileValue)
-        Dim strValue As IniFileValue
+        Dim iniValue As IniFileValue
 
         If strType <> "SYS" Then
             readINIFile(strSchemaINIFile, strType)
@@ -123,10 +118,10 @@ Public Module INIFunctions
         currentReader.Close()
 
         keyToFind = strItem
-        strValue = currentValues.Find(AddressOf iniKey)
+        iniValue = currentValues.Find(AddressOf iniKey)
 
-        If Not strValue Is Nothing Then
-            Return strValue.Value
+        If Not iniValue Is Nothing Then
+            Return iniValue.Value
         Else
             Return ""
         End If
