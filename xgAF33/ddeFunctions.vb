@@ -36,19 +36,16 @@ Module ddeFunctions
           retVal = ""
         End If
       End If
-      Return (NDde.Server.DdeServer.PokeResult.Processed)
+      Return NDde.Server.DdeServer.PokeResult.Processed
     End Function
 
     Protected Overrides Function OnRequest(ByVal conversation As NDde.Server.DdeConversation, ByVal item As String, ByVal format As Integer) As NDde.Server.DdeServer.RequestResult
-      Dim rr As NDde.Server.DdeServer.RequestResult
       If conversation.Topic.Equals("AddressFrm") And item.Equals("Text3") Then
         If retVal = "" Then
-          rr = New NDde.Server.DdeServer.RequestResult(blank)
-          Return rr
+          Return New NDde.Server.DdeServer.RequestResult(blank)
         Else
           ' Encoding.ASCII turns characters outside ASCII into "?".
-          rr = New NDde.Server.DdeServer.RequestResult(System.Text.Encoding.ASCII.GetBytes(retVal))
-          Return rr
+          Return New NDde.Server.DdeServer.RequestResult(System.Text.Encoding.ASCII.GetBytes(retVal))
         End If
       End If
       Return NDde.Server.DdeServer.RequestResult.NotProcessed

@@ -1,10 +1,10 @@
 Public Class dlgHints
 
 
-    Private _p1 As DataTable
+    Private _hints As DataTable
 
-    Public Sub New(ByVal p1 As DataTable)
-        Me._p1 = p1
+    Public Sub New(ByVal hints As DataTable)
+        Me._hints = hints
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
 
@@ -13,7 +13,7 @@ Public Class dlgHints
     Private Sub dlgHints_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Bound here, after InitializeComponent creates the grid; column headers are hidden, so
         ' table column names never show.
-        Me.dgvHints.DataSource = Me._p1
+        Me.dgvHints.DataSource = Me._hints
 
     End Sub
 
