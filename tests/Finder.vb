@@ -12,7 +12,7 @@ Public Module Finder
         valdeRio.INIFunctions.setSysINILocation(ini)
         Address.addressFrm = New frmFindAddress
         Address.gvDebug = valdeRio.INIFunctions.GetPrivateINIInt("Setup", "Debug", "SYS") = 1
-        Address.intTwixperRow = 265
+        Address.intTwipsPerRow = 265
         Address.intDBRecords = valdeRio.AFFunctions.countDBRecords("", "", False)
         Address.gvMinHits = valdeRio.INIFunctions.GetPrivateINIInt("Setup", "HitsThreshold", "SYS")
         Address.gvMaxHits = valdeRio.INIFunctions.GetPrivateINIInt("Setup", "MaxHits", "SYS")

@@ -14,7 +14,7 @@ Module Address
   Public intDBStreetRecords As Long
 
   Public blnShowPicture As Boolean
-  Public intTwixperRow As Integer
+  Public intTwipsPerRow As Integer
 
   Public xgLicensed As Boolean
 
@@ -41,7 +41,7 @@ Module Address
   <STAThread()>
   Sub Main()
     Dim strIniFile As String
-    Dim strTwixsPerRowString As String
+    Dim strTwipsPerRow As String
     Dim aryDataTypes As Array
     Dim blnDBSet As Boolean
     Dim strScreenWidth As String
@@ -75,13 +75,13 @@ Module Address
 
           gvDataBaseName = valdeRio.INIFunctions.GetPrivateINIString("Setup", "DatabaseName", "SYS")
 
-          strTwixsPerRowString = valdeRio.INIFunctions.GetPrivateINIString("Setup", "TwixsPerRow", "SYS")
-          If strTwixsPerRowString.Trim <> "" Then
+          strTwipsPerRow = valdeRio.INIFunctions.GetPrivateINIString("Setup", "TwixsPerRow", "SYS")
+          If strTwipsPerRow.Trim <> "" Then
             ' A non-numeric TwixsPerRow makes CInt throw, which lands in the Catch below and the
             ' form is never shown.
-            intTwixperRow = CInt(strTwixsPerRowString)
+            intTwipsPerRow = CInt(strTwipsPerRow)
           Else
-            intTwixperRow = 265   'original value
+            intTwipsPerRow = 265   'original value
           End If
 
           If gvDebug = True Then

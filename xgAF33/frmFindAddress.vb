@@ -119,8 +119,8 @@ Public Class frmFindAddress
     End Sub
 
     Private Sub cmdSearch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearch.Click
-        Dim icmd As String
-        Dim Fld1 As String
+        Dim KeyAndStatus As String
+        Dim AllFieldsText As String
         Dim dtResults As New DataTable
 
         Dim SearchString As String
@@ -140,7 +140,7 @@ Public Class frmFindAddress
 
         'get the search string and the no of words
         Dim NumWords As Integer
-        Dim StrTmp As Object
+        Dim SearchText As Object
 
         'remove the picStartImage
         If Not lstDBResults.Visible Then
@@ -152,50 +152,50 @@ Public Class frmFindAddress
 
         intMatches = 0
 
-        StrTmp = txtCriteria.Text.Trim
+        SearchText = txtCriteria.Text.Trim
         'if not All Datatypes then add a wild card to the datatype
         If cboDataType.Text.Trim <> "ALL DATATYPES" Then
-            StrTmp = StrTmp & " " & cboDataType.Text.Trim
+            SearchText = SearchText & " " & cboDataType.Text.Trim
         End If
 
         'replace any commas in the string by spaces, and remove * and replace by %
-        StrTmp = StrTmp.Replace(",", " ")
-        StrTmp = StrTmp.Replace("*", "%")
+        SearchText = SearchText.Replace(",", " ")
+        SearchText = SearchText.Replace("*", "%")
         'remove double quotes - they would end the text values in the query
-        StrTmp = StrTmp.Replace("""", "")
+        SearchText = SearchText.Replace("""", "")
 
         'remove double spaces
-        While countOccurrence(StrTmp, "  ") <> 0
-            StrTmp = StrTmp.Replace("  ", " ")
+        While countOccurrence(SearchText, "  ") <> 0
+            SearchText = SearchText.Replace("  ", " ")
         End While
 
         'get out of here if the string is empty
-        If StrTmp = "" Then
+        If SearchText = "" Then
             MessageBox.Show("You must enter at least part of an address !", "Address Finder", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
 
         'count the words in the search string
-        NumWords = countOccurrence(StrTmp, " ") + 1
+        NumWords = countOccurrence(SearchText, " ") + 1
 
-        SearchString = StrTmp
+        SearchString = SearchText
         'rebuild the search string with any repeated words removed
-        StrTmp = ""
+        SearchText = ""
         For i = 1 To NumWords
-            If (" " & StrTmp & " ").IndexOf(" " & Extract(SearchString, " ", i) & " ") = -1 Then
-                If StrTmp = "" Then
-                    StrTmp = Extract(SearchString, " ", i)
+            If (" " & SearchText & " ").IndexOf(" " & Extract(SearchString, " ", i) & " ") = -1 Then
+                If SearchText = "" Then
+                    SearchText = Extract(SearchString, " ", i)
                 Else
-                    StrTmp = StrTmp & " " & Extract(SearchString, " ", i)
+                    SearchText = SearchText & " " & Extract(SearchString, " ", i)
                 End If
             End If
         Next
 
         'display the modified search string
-        If gvDebug Then MessageBox.Show(StrTmp, "Search string after tidying")
+        If gvDebug Then MessageBox.Show(SearchText, "Search string after tidying")
 
         'recount the words in the search string
-        NumWords = countOccurrence(StrTmp, " ") + 1
+        NumWords = countOccurrence(SearchText, " ") + 1
 
         'only process a max of 5 words
         If NumWords > 5 Then
@@ -216,7 +216,7 @@ Public Class frmFindAddress
         HitCount = 999999
         'search each word
         For i = 1 To NumWords
-            SearchString = Extract(StrTmp, " ", i)
+            SearchString = Extract(SearchText, " ", i)
 
             'find how many times the search value occurs in the indexes (don't discard of wildcard)
             intRes = countHits(SearchString)
@@ -245,7 +245,7 @@ Public Class frmFindAddress
 
             ElseIf j > 0 And gvStreetTypeList.IndexOf("#" & SearchString.ToUpper & "#") <> -1 Then
 
-                StreetNameWord = Extract(StrTmp, " ", i - 1)
+                StreetNameWord = Extract(SearchText, " ", i - 1)
                 If StreetNameWord.Substring(StreetNameWord.Length - 1, 1) = "%" Then
                     StreetNameWord = " Like """ & StreetNameWord
                 Else
@@ -254,7 +254,7 @@ Public Class frmFindAddress
                 StreetQry = " (AddressPoint.StreetNameInd" & StreetNameWord & _
                       """) AND (AddressPoint.StreetTypeInd=""" & SearchString & """) "
 
-                If Extract(StrTmp, " ", i - 1) = SearchWords(j) Then
+                If Extract(SearchText, " ", i - 1) = SearchWords(j) Then
                     SearchWords(j) = ""
                     j = j - 1
                 Else
@@ -279,16 +279,16 @@ Public Class frmFindAddress
         Next
 
         'build the combined field expression used in the Like conditions
-        Fld1 = """ "" & [Datatype] & "" "" & [Department] & "" "" & [POBoxNum] & "" "" & [Organisation] & "" "" & [HouseNumber] & "" "" & [SubBuilding] & "" "" & [buildingName] & "" "" & [Street] & "" "" & " _
+        AllFieldsText = """ "" & [Datatype] & "" "" & [Department] & "" "" & [POBoxNum] & "" "" & [Organisation] & "" "" & [HouseNumber] & "" "" & [SubBuilding] & "" "" & [buildingName] & "" "" & [Street] & "" "" & " _
               & "[DependentThoroughfare] & "" "" & [PostTown] & "" "" & [DependentLocality] & "" "" & [DoubleDependentLocality] & "" "" & [CountyName] & "" "" & [PostCode] & "" """
 
-        icmd = "AddressPoint.[Key], IIf(AddressPoint.NLPGStatus <> " & Convert.ToChar(34) & Convert.ToChar(34) & "," & Convert.ToChar(34) & "[" & Convert.ToChar(34) & " & AddressPoint.NLPGStatus & " & Convert.ToChar(34) & "]  " & Convert.ToChar(34) & ",) & "
+        KeyAndStatus = "AddressPoint.[Key], IIf(AddressPoint.NLPGStatus <> " & Convert.ToChar(34) & Convert.ToChar(34) & "," & Convert.ToChar(34) & "[" & Convert.ToChar(34) & " & AddressPoint.NLPGStatus & " & Convert.ToChar(34) & "]  " & Convert.ToChar(34) & ",) & "
 
         ' put the remaining search words into the query
         Dim StrLike As String
         StrLike = ""
         For i = 1 To j
-            StrLike = StrLike & " AND (" & Fld1 & " Like ""% " & SearchWords(i) & " %"" ) "
+            StrLike = StrLike & " AND (" & AllFieldsText & " Like ""% " & SearchWords(i) & " %"" ) "
         Next
 
         If StreetQry = "" Then
@@ -329,21 +329,21 @@ Public Class frmFindAddress
                         End If
 
                         If StrLike = "" Then
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPoint WHERE (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPoint WHERE (" _
                                     & TypeFilter & StreetQry & ") ORDER BY AddressPoint.AllFields;"
                         Else
                             If StreetQry = "" Then
                                 If SearchWords(j1) > "" Then
                                     'and use the first one as the primary key
-                                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                                         & TypeFilter & " (AddressPointLUT.Text " & SearchSigns(j1) & " """ & SearchWords(j1) & """) " & StrLike & ") ORDER BY AddressPoint.AllFields;"
                                 Else
                                     'if no street name then just use the rest of the string
-                                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
+                                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
                                         & TypeFilter & StrLike.Substring(4, StrLike.Length - 4) & ") ORDER BY AddressPoint.AllFields;"
                                 End If
                             Else
-                                Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPoint WHERE (" _
+                                Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPoint WHERE (" _
                                     & TypeFilter & StreetQry & StrLike & ") ORDER BY AddressPoint.AllFields;"
                             End If
                         End If
@@ -351,29 +351,29 @@ Public Class frmFindAddress
                         'few enough hits so only one word is indexed - use this to get the match
                         If SearchWords(j1) > "" Then
                             'and use the first one as the primary key
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                                 & TypeFilter & " ((AddressPointLUT.Text = """ & SearchWords(j1) & """)) " & StrLike & ") ORDER BY AddressPoint.Display;"
                         Else
                             'if no street name then just use the rest of the string
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
                                 & TypeFilter & StrLike.Substring(4, StrLike.Length - 4) & ") ORDER BY AddressPoint.Display;"
                         End If
                     End If
                 Case 1
                     'only one hit so roll the single value against all the like values
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """)) " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.AllFields;"
                 Case 2
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM (AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] Where (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM (AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] Where (" _
                          & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) And (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """))  " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.AllFields;"
                 Case 3
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM ((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM ((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) AND (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) AND (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """))  " & StrLike & StreetQryAnd & ") order by AddressPoint.AllFields;"
                 Case 4
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key] WHERE (" _
                          & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) AND (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) AND (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """) AND (AddressPointLUT_3.Text " & ComparisonSign(4) & " """ & IndexWord(4) & """))  " & StrLike & StreetQryAnd & ") order by AddressPoint.AllFields;"
                 Case 5
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT AS AddressPointLUT_4 INNER JOIN (AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key]) ON AddressPointLUT_4.[Key] = AddressPointLUT_3.[Key] Where (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.AllFields as XDisplay FROM AddressPointLUT AS AddressPointLUT_4 INNER JOIN (AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key]) ON AddressPointLUT_4.[Key] = AddressPointLUT_3.[Key] Where (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) And (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) And (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """) And (AddressPointLUT_3.Text " & ComparisonSign(4) & " """ & IndexWord(4) & """) And (AddressPointLUT_4.Text " & ComparisonSign(5) & " """ & IndexWord(5) & """))  " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.AllFields;"
 
                 Case Else
@@ -392,49 +392,49 @@ Public Class frmFindAddress
                         End If
 
                         If StrLike = "" Then
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display as XDisplay FROM AddressPoint WHERE (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display as XDisplay FROM AddressPoint WHERE (" _
                                 & TypeFilter & StreetQry & ") ORDER BY AddressPoint.Display;"
                         ElseIf StreetQry = "" Then
                             If SearchWords(j1) > "" Then
                                 'and use the first one as the primary key
-                                Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                                Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                                     & TypeFilter & " (AddressPointLUT.Text " & SearchSigns(j1) & " """ & SearchWords(j1) & """) " & StrLike & ") ORDER BY AddressPoint.Display;"
                             Else
                                 'if no street name then just use the rest of the string
-                                Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
+                                Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
                                     & TypeFilter & StrLike.Substring(4, StrLike.Length - 4) & ") ORDER BY AddressPoint.Display;"
                             End If
                         Else
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPoint WHERE (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPoint WHERE (" _
                                 & TypeFilter & StreetQry & StrLike & ") ORDER BY AddressPoint.Display;"
                         End If
                     Else
                         'few enough hits so only one word is indexed - use this to get the match
                         If SearchWords(j1) > "" Then
                             'and use the first one as the primary key
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                                 & TypeFilter & " ((AddressPointLUT.Text = """ & SearchWords(j1) & """)) " & StrLike & ") ORDER BY AddressPoint.Display;"
                         Else
                             'if no street name then just use the rest of the string
-                            Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
+                            Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE  (" _
                                 & TypeFilter & StrLike.Substring(4, StrLike.Length - 4) & ") ORDER BY AddressPoint.Display;"
                         End If
                     End If
                 Case 1
                     'only one hit so roll the single value against all the like values
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """)) " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.Display;"
                 Case 2
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM (AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] Where (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM (AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] Where (" _
                          & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) And (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """))  " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.Display;"
                 Case 3
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM ((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM ((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key] WHERE (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) AND (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) AND (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """))  " & StrLike & StreetQryAnd & ") order by Display;"
                 Case 4
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key] WHERE (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key] WHERE (" _
                          & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) AND (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) AND (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """) AND (AddressPointLUT_3.Text " & ComparisonSign(4) & " """ & IndexWord(4) & """))  " & StrLike & StreetQryAnd & ") order by Display;"
                 Case 5
-                    Qry = "SELECT DISTINCTROW " & icmd & "AddressPoint.Display As XDisplay FROM AddressPointLUT AS AddressPointLUT_4 INNER JOIN (AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key]) ON AddressPointLUT_4.[Key] = AddressPointLUT_3.[Key] Where (" _
+                    Qry = "SELECT DISTINCTROW " & KeyAndStatus & "AddressPoint.Display As XDisplay FROM AddressPointLUT AS AddressPointLUT_4 INNER JOIN (AddressPointLUT AS AddressPointLUT_3 INNER JOIN (((AddressPointLUT INNER JOIN AddressPointLUT AS AddressPointLUT_1 ON AddressPointLUT.[Key] = AddressPointLUT_1.[Key]) INNER JOIN AddressPointLUT AS AddressPointLUT_2 ON AddressPointLUT_1.[Key] = AddressPointLUT_2.[Key]) INNER JOIN AddressPoint ON AddressPointLUT.[Key] = AddressPoint.[Key]) ON AddressPointLUT_3.[Key] = AddressPointLUT_2.[Key]) ON AddressPointLUT_4.[Key] = AddressPointLUT_3.[Key] Where (" _
                           & TypeFilter & " ((AddressPointLUT.Text " & ComparisonSign(1) & " """ & IndexWord(1) & """) And (AddressPointLUT_1.Text " & ComparisonSign(2) & " """ & IndexWord(2) & """) And (AddressPointLUT_2.Text " & ComparisonSign(3) & " """ & IndexWord(3) & """) And (AddressPointLUT_3.Text " & ComparisonSign(4) & " """ & IndexWord(4) & """) And (AddressPointLUT_4.Text " & ComparisonSign(5) & " """ & IndexWord(5) & """))  " & StrLike & StreetQryAnd & ") ORDER BY AddressPoint.Display;"
                 Case Else
                     GoTo connect_block
@@ -755,8 +755,8 @@ exit_sub:
         Dim cmd As OleDbCommand
         Dim xMap, yMap As Long
         Dim intRetCode As Integer
-        Dim dhs As OleDbDataReader
-        Dim HMFlag As Integer
+        Dim rdr As OleDbDataReader
+        Dim MarkFlag As Integer
 
         Try
             dbCon.Open()
@@ -768,20 +768,20 @@ exit_sub:
                 cmd = New OleDbCommand("Select OSAPR,AllFields From AddressPoint" & _
                    " Where [Key] = ?", dbCon)
                 cmd.Parameters.AddWithValue("Key", lstDBResults.SelectedValue)
-                dhs = cmd.ExecuteReader
+                rdr = cmd.ExecuteReader
 
                 ' Check that the record can be found
-                If dhs.HasRows Then
+                If rdr.HasRows Then
 
                     ' Clear the Clipboard (and place text there as well)
                     Clipboard.Clear()
-                    dhs.Read()
-                    Clipboard.SetText(dhs("AllFields"))
+                    rdr.Read()
+                    Clipboard.SetText(rdr("AllFields"))
 
                     MessageBox.Show("The following address has been placed on the clipboard: " & Convert.ToChar(13) _
-                                    & Convert.ToChar(10) & Convert.ToChar(13) & Convert.ToChar(10) & dhs("OSAPR") _
+                                    & Convert.ToChar(10) & Convert.ToChar(13) & Convert.ToChar(10) & rdr("OSAPR") _
                                     & Convert.ToChar(13) & Convert.ToChar(10) & Convert.ToChar(13) & Convert.ToChar(10) _
-                                    & dhs("AllFields"), "Address Finder " & My.Application.Info.Version.ToString)
+                                    & rdr("AllFields"), "Address Finder " & My.Application.Info.Version.ToString)
                 End If
 
             Else
@@ -791,37 +791,37 @@ exit_sub:
                 cmd = New OleDbCommand("Select OSAPR,AllFields, Easting, Northing, Start_Easting, Start_Northing, End_Easting, End_Northing From AddressPoint" & _
                     " Where [Key] = ?", dbCon)
                 cmd.Parameters.AddWithValue("Key", lstDBResults.SelectedValue)
-                dhs = cmd.ExecuteReader
+                rdr = cmd.ExecuteReader
 
                 ' Check that the record can be found
-                If dhs.HasRows Then
-                    dhs.Read()
+                If rdr.HasRows Then
+                    rdr.Read()
 
                     If mnuMarkLocation.Checked Then
-                        HMFlag = 1
+                        MarkFlag = 1
                     Else
-                        HMFlag = 0
+                        MarkFlag = 0
                     End If
 
                     'see if the easting has been used instead
                     'to preserve compatibility only replace easting if its value = 0
-                    If Not Convert.IsDBNull(dhs("Easting")) And Not Convert.IsDBNull(dhs("Northing")) Then
+                    If Not Convert.IsDBNull(rdr("Easting")) And Not Convert.IsDBNull(rdr("Northing")) Then
                         ' look for the "centre" coordinates
-                        If dhs("Easting") > 0 And dhs("Northing") > 0 Then
-                            xMap = CLng(CDbl(dhs("Easting")))
-                            yMap = CLng(CDbl(dhs("Northing")))
-                        ElseIf Not Convert.IsDBNull(dhs("Start_Easting")) And Not Convert.IsDBNull(dhs("End_Easting")) And Not Convert.IsDBNull(dhs("Start_Northing")) And Not Convert.IsDBNull(dhs("End_Northing")) Then
+                        If rdr("Easting") > 0 And rdr("Northing") > 0 Then
+                            xMap = CLng(CDbl(rdr("Easting")))
+                            yMap = CLng(CDbl(rdr("Northing")))
+                        ElseIf Not Convert.IsDBNull(rdr("Start_Easting")) And Not Convert.IsDBNull(rdr("End_Easting")) And Not Convert.IsDBNull(rdr("Start_Northing")) And Not Convert.IsDBNull(rdr("End_Northing")) Then
                             ' If no "central" coordinates then use the midpoint of the linear coordinates
-                            xMap = CLng((CDbl(dhs("Start_Easting")) + CDbl(dhs("End_Easting"))) / 2)
-                            yMap = CLng((CDbl(dhs("Start_Northing")) + CDbl(dhs("End_Northing"))) / 2)
+                            xMap = CLng((CDbl(rdr("Start_Easting")) + CDbl(rdr("End_Easting"))) / 2)
+                            yMap = CLng((CDbl(rdr("Start_Northing")) + CDbl(rdr("End_Northing"))) / 2)
                         Else
                             xMap = 0
                             yMap = 0
                         End If
-                    ElseIf Not Convert.IsDBNull(dhs("Start_Easting")) And Not Convert.IsDBNull(dhs("End_Easting")) And Not Convert.IsDBNull(dhs("Start_Northing")) And Not Convert.IsDBNull(dhs("End_Northing")) Then
+                    ElseIf Not Convert.IsDBNull(rdr("Start_Easting")) And Not Convert.IsDBNull(rdr("End_Easting")) And Not Convert.IsDBNull(rdr("Start_Northing")) And Not Convert.IsDBNull(rdr("End_Northing")) Then
                         ' If no "central" coordinates then use the midpoint of the linear coordinates
-                        xMap = CLng((CDbl(dhs("Start_Easting")) + CDbl(dhs("End_Easting"))) / 2)
-                        yMap = CLng((CDbl(dhs("Start_Northing")) + CDbl(dhs("End_Northing"))) / 2)
+                        xMap = CLng((CDbl(rdr("Start_Easting")) + CDbl(rdr("End_Easting"))) / 2)
+                        yMap = CLng((CDbl(rdr("Start_Northing")) + CDbl(rdr("End_Northing"))) / 2)
                     Else
                         xMap = 0
                         yMap = 0
@@ -830,11 +830,11 @@ exit_sub:
                     If gvCalledBy = "Access" Then 'if Access then close the form and send data via DDE
                         ' Display the Coordinates to transfer to DDE
 
-                        If gvDebug Then MessageBox.Show("ACCESS: " & dhs("OSAPR") & "##" & dhs("AllFields") & "##" & xMap & "##" & _
-                                     yMap & "##" & HMFlag & "##" & CInt(zoomScale) & "##" & gvPointStyle)
+                        If gvDebug Then MessageBox.Show("ACCESS: " & rdr("OSAPR") & "##" & rdr("AllFields") & "##" & xMap & "##" & _
+                                     yMap & "##" & MarkFlag & "##" & CInt(zoomScale) & "##" & gvPointStyle)
 
-                        retVal = dhs("OSAPR") & "##" & dhs("AllFields") & "##" & xMap & "##" & _
-                                     yMap & "##" & HMFlag & "##" & CInt(zoomScale) & "##" & gvPointStyle
+                        retVal = rdr("OSAPR") & "##" & rdr("AllFields") & "##" & xMap & "##" & _
+                                     yMap & "##" & MarkFlag & "##" & CInt(zoomScale) & "##" & gvPointStyle
 
                         'waits for response from calling application
                         While retVal <> ""
@@ -850,11 +850,11 @@ exit_sub:
 
                         If gvCalledBy.ToUpper = "ARCMAP" Then
                             If xMap <> 0 And yMap <> 0 Then
-                                If gvDebug Then MessageBox.Show("ARCMAP: ADDRESSFINDER:" & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & HMFlag & "#" & CInt(zoomScale) _
+                                If gvDebug Then MessageBox.Show("ARCMAP: ADDRESSFINDER:" & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & MarkFlag & "#" & CInt(zoomScale) _
                                     & "#" & gvPointStyle)
 
                                 ' Assign the ddeCmd variable
-                                ddeCmd = "ADDRESSFINDER:" & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & HMFlag & "#" & CInt(zoomScale) _
+                                ddeCmd = "ADDRESSFINDER:" & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & MarkFlag & "#" & CInt(zoomScale) _
                                     & "#" & gvPointStyle
 
                                 'this message needs to be sent before processing can continue
@@ -877,11 +877,11 @@ exit_sub:
 
                                 If intRetCode = 0 Then
                                     If xMap <> 0 And yMap <> 0 Then
-                                        If gvDebug Then MessageBox.Show("Else: LinkExecute " & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & HMFlag & "#" & CInt(zoomScale) _
+                                        If gvDebug Then MessageBox.Show("Else: LinkExecute " & xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & MarkFlag & "#" & CInt(zoomScale) _
                                               & "#" & gvPointStyle)
 
                                         ' Assign the ddeCmd variable
-                                        ddeCmd = xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & HMFlag & "#" & CInt(zoomScale) _
+                                        ddeCmd = xMap & "#" & yMap & "#" & lstDBResults.SelectedValue & "#" & MarkFlag & "#" & CInt(zoomScale) _
                                             & "#" & gvPointStyle
 
                                         'put the command here
@@ -943,7 +943,7 @@ exit_sub:
                 End If
 
                 intNewHeight = NumRecords
-                intNewHeight = CInt(intNewHeight * (intTwixperRow / 20))
+                intNewHeight = CInt(intNewHeight * (intTwipsPerRow / 20))
 
                 Me.Height = 184 + intNewHeight
 

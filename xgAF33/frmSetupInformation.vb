@@ -1,6 +1,3 @@
-Imports OleDb
-Imports System.Math
-
 Public Class frmSetupInformation
 
     Public Sub New()
@@ -23,35 +20,35 @@ Public Class frmSetupInformation
         ' DataBase Name should fit into two lines. If it's larger than 2 lines
         ' then break it at the directory separators.
         If Address.gvDataBaseName.Length > 43 Then
-            Dim Idx1, Idx2, x As Integer
+            Dim firstBreak, nextBreak, secondBreak As Integer
 
-            Idx1 = 0
-            Idx2 = 0
-            While Idx2 < 43
+            firstBreak = 0
+            nextBreak = 0
+            While nextBreak < 43
                 ' Keeps the last backslash at or before position 43; backslashes at 2, 20, 40 and
-                ' 50 leave Idx1 at 40.
-                Idx2 = Address.gvDataBaseName.IndexOf("\", Idx1 + 1)
-                If Idx2 > 43 Or Idx2 = -1 Then Exit While
-                Idx1 = Idx2
+                ' 50 leave firstBreak at 40.
+                nextBreak = Address.gvDataBaseName.IndexOf("\", firstBreak + 1)
+                If nextBreak > 43 Or nextBreak = -1 Then Exit While
+                firstBreak = nextBreak
             End While
 
             If Address.gvDataBaseName.Length > 86 Then
-                x = Idx1 : Idx2 = 0
-                While Idx2 < 86
+                secondBreak = firstBreak : nextBreak = 0
+                While nextBreak < 86
                     ' Same search for a second break, starting after the first and ending at
                     ' position 86.
-                    Idx2 = Address.gvDataBaseName.IndexOf("\", x + 1)
-                    If Idx2 > 86 Or Idx2 = -1 Then Exit While
-                    x = Idx2
+                    nextBreak = Address.gvDataBaseName.IndexOf("\", secondBreak + 1)
+                    If nextBreak > 86 Or nextBreak = -1 Then Exit While
+                    secondBreak = nextBreak
                 End While
-                DBName.Text = Address.gvDataBaseName.Substring(0, Idx1) & " " & _
-                    Address.gvDataBaseName.Substring(Idx1 + 1, Math.Max(x - Idx1 - 1, 0)) & " " & _
-                    Address.gvDataBaseName.Substring(x + 1, Address.gvDataBaseName.Length - x - 1)
+                DBName.Text = Address.gvDataBaseName.Substring(0, firstBreak) & " " & _
+                    Address.gvDataBaseName.Substring(firstBreak + 1, Math.Max(secondBreak - firstBreak - 1, 0)) & " " & _
+                    Address.gvDataBaseName.Substring(secondBreak + 1, Address.gvDataBaseName.Length - secondBreak - 1)
 
             Else
-                ' The backslash at Idx1 is replaced by spaces so the label can wrap there.
-                DBName.Text = Address.gvDataBaseName.Substring(0, Idx1) & "  " & _
-                    Address.gvDataBaseName.Substring(Idx1 + 1, Address.gvDataBaseName.Length - Idx1 - 1)
+                ' The backslash at firstBreak is replaced by spaces so the label can wrap there.
+                DBName.Text = Address.gvDataBaseName.Substring(0, firstBreak) & "  " & _
+                    Address.gvDataBaseName.Substring(firstBreak + 1, Address.gvDataBaseName.Length - firstBreak - 1)
             End If
         Else
             DBName.Text = Address.gvDataBaseName
