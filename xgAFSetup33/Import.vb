@@ -1913,10 +1913,10 @@ TheNextLine:
     ''' shown here, and False is returned so that the caller stops the import.
     ''' </summary>
     Public Function TranslateNTF(ByVal strNTFFile As String, ByVal dtFieldList As DataTable) As Boolean
-        Dim teststr As String
+        Dim fieldKey As String
         Dim db As DAO.Database
         Dim dBEng As DAO.DBEngine = New DAO.DBEngine
-        Dim intTemp As Integer
+        Dim valueEnd As Integer
         Dim row As Integer
 
         ' Index 0 is unused and indexes 1 and 2 hold X and Y. At most 18 more fields can be
@@ -1924,12 +1924,12 @@ TheNextLine:
         Dim NTF_Fields(20) As NTF_Fields_Type
 
         Dim numberOfFields As Integer
-        Dim currentChar As Integer
+        Dim fieldIndex As Integer
         Dim fieldValue(20) As String
         Dim rs As DAO.Recordset
         Dim reader As System.IO.StreamReader = Nothing
         Dim intOffSet As Integer
-        Dim strTempStr As String
+        Dim strRecord As String
         Dim strReadNTF As String
 
         Try
@@ -1949,77 +1949,77 @@ TheNextLine:
             reader = New System.IO.StreamReader(strNTFFile)
             While Not reader.EndOfStream
                 ' get the next record from file
-                strTempStr = ""
+                strRecord = ""
                 Do
                     strReadNTF = reader.ReadLine
                     'strReadNTF is the content of a line
                     If strReadNTF > "" Then
-                        If strTempStr <> "" Then
-                            strTempStr = strTempStr.Substring(0, strTempStr.Length - 2) & strReadNTF.Substring(2)
+                        If strRecord <> "" Then
+                            strRecord = strRecord.Substring(0, strRecord.Length - 2) & strReadNTF.Substring(2)
                         Else
-                            strTempStr = strReadNTF
+                            strRecord = strReadNTF
                         End If
                     End If
-                Loop Until strTempStr.Substring(strTempStr.Length - 2, 2) = "0%"
+                Loop Until strRecord.Substring(strRecord.Length - 2, 2) = "0%"
 
-                If strTempStr.Substring(0, 2) = "40" Then
+                If strRecord.Substring(0, 2) = "40" Then
                     ' add an NTF field to the list
                     numberOfFields += 1
-                    NTF_Fields(numberOfFields).Key = strTempStr.Substring(2, 2)
+                    NTF_Fields(numberOfFields).Key = strRecord.Substring(2, 2)
                     ' Three blanks in the length columns mean a variable-length field. The
                     ' description starts at character 12.
-                    If strTempStr.Substring(4, 3) = "   " Then
+                    If strRecord.Substring(4, 3) = "   " Then
                         NTF_Fields(numberOfFields).Len = 0
                     Else
-                        NTF_Fields(numberOfFields).Len = CInt(strTempStr.Substring(4, 3))
+                        NTF_Fields(numberOfFields).Len = CInt(strRecord.Substring(4, 3))
                     End If
-                    NTF_Fields(numberOfFields).Desc = strTempStr.Substring(12)
+                    NTF_Fields(numberOfFields).Desc = strRecord.Substring(12)
                 End If
 
-                If strTempStr.Substring(0, 2) = "21" Then
+                If strRecord.Substring(0, 2) = "21" Then
 
                     ' extract location from header record
-                    fieldValue(1) = CDbl(strTempStr.Substring(13, 8))
+                    fieldValue(1) = CDbl(strRecord.Substring(13, 8))
                     ' Easting and northing are the 8 characters at offsets 13 and 21. They are
                     ' parsed as Double and stored back as text.
-                    fieldValue(2) = CDbl(strTempStr.Substring(21, 8))
+                    fieldValue(2) = CDbl(strRecord.Substring(21, 8))
                 End If
 
                 intOffSet = 0
 
                 ' The first 8 characters are dropped, and the rest is read as pairs of a
                 ' two-character key followed by a value, up to the "0%" terminator.
-                If strTempStr.Substring(0, 2) = "14" Then
+                If strRecord.Substring(0, 2) = "14" Then
                     ' shear off the record number & dump it
-                    strTempStr = strTempStr.Substring(8, strTempStr.Length - 8)
-                    teststr = strTempStr.Substring(intOffSet, 2)
+                    strRecord = strRecord.Substring(8, strRecord.Length - 8)
+                    fieldKey = strRecord.Substring(intOffSet, 2)
                     intOffSet = intOffSet + 2
 
-                    Do Until teststr = "0%"
-                        currentChar = 1
+                    Do Until fieldKey = "0%"
+                        fieldIndex = 1
                         ' Keys are searched from index 1. A key that no earlier "40" record
                         ' declared runs the search past the declared fields, and the file ends in
                         ' the error handler below.
-                        Do Until teststr = NTF_Fields(currentChar).Key
-                            currentChar = currentChar + 1
+                        Do Until fieldKey = NTF_Fields(fieldIndex).Key
+                            fieldIndex = fieldIndex + 1
                         Loop
 
                         ' A length of 0 marks a variable-length value ended by a backslash.
                         ' Otherwise the value is exactly Len characters. Either way the next two
                         ' characters are the next key. For example, a key with Len 8 moves the
                         ' offset on by 8 and then by 2 more for the next key.
-                        If NTF_Fields(currentChar).Len > 0 Then
+                        If NTF_Fields(fieldIndex).Len > 0 Then
                             ' value is fixed length
-                            fieldValue(currentChar) = strTempStr.Substring(intOffSet, NTF_Fields(currentChar).Len)
-                            intOffSet = intOffSet + NTF_Fields(currentChar).Len
+                            fieldValue(fieldIndex) = strRecord.Substring(intOffSet, NTF_Fields(fieldIndex).Len)
+                            intOffSet = intOffSet + NTF_Fields(fieldIndex).Len
                         Else
                             ' value is variable length, terminated by  "\"
-                            intTemp = strTempStr.IndexOf("\", intOffSet)
-                            fieldValue(currentChar) = strTempStr.Substring(intOffSet, intTemp - intOffSet)
-                            intOffSet = intTemp + 1
+                            valueEnd = strRecord.IndexOf("\", intOffSet)
+                            fieldValue(fieldIndex) = strRecord.Substring(intOffSet, valueEnd - intOffSet)
+                            intOffSet = valueEnd + 1
                         End If
 
-                        teststr = strTempStr.Substring(intOffSet, 2)
+                        fieldKey = strRecord.Substring(intOffSet, 2)
                         intOffSet = intOffSet + 2
                     Loop
 
@@ -2029,16 +2029,16 @@ TheNextLine:
                     For row = 0 To dtFieldList.Rows.Count - 1
 
                         ' find required field
-                        currentChar = 1
+                        fieldIndex = 1
                         ' Every NTF code in AddressFieldsToIndex must be declared in the file, or
                         ' this search runs past the declared fields.
-                        Do While dtFieldList.Rows(row)("NTF") <> NTF_Fields(currentChar).Key
-                            currentChar = currentChar + 1
+                        Do While dtFieldList.Rows(row)("NTF") <> NTF_Fields(fieldIndex).Key
+                            fieldIndex = fieldIndex + 1
                         Loop
                         ' Empty values leave the target field untouched, so it stays at its table
                         ' default.
-                        If fieldValue(currentChar) > "" Then
-                            rs.Fields(dtFieldList.Rows(row)("FieldName")).Value = fieldValue(currentChar)
+                        If fieldValue(fieldIndex) > "" Then
+                            rs.Fields(dtFieldList.Rows(row)("FieldName")).Value = fieldValue(fieldIndex)
                         End If
                     Next
                     rs.Update()
