@@ -24,7 +24,7 @@ Public Class CallerServer
 
 End Class
 
-''' <summary>Address Finder called by MapInfo and ArcMap (F7, F8) and closing them (F14).</summary>
+''' <summary>Address Finder called by MapInfo and ArcMap and closing them.</summary>
 Public Class CallingProgramTests
     Implements IDisposable
 
@@ -91,7 +91,7 @@ Public Class CallingProgramTests
 
 End Class
 
-''' <summary>Address Finder called by Access (F6); the job ends its process, so it runs in a child.</summary>
+''' <summary>Address Finder called by Access; the job ends its process, so it runs in a child.</summary>
 Public Class AccessTests
 
     <Fact>

@@ -1,6 +1,6 @@
 Imports xgAFSetup3_3
 
-''' <summary>Custom databases: configure (S15), import a custom database (S12) and a MapInfo BS7666 database (S11).</summary>
+''' <summary>Custom databases: configure, import a custom database and a MapInfo BS7666 database.</summary>
 Public Class CustomDatabaseTests
     Implements IDisposable
 

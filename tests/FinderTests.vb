@@ -1,6 +1,6 @@
 Imports xgAF3_3
 
-''' <summary>Address Finder's jobs behind the licence gate (F2-F5, F9-F14).</summary>
+''' <summary>Address Finder's jobs behind the licence gate.</summary>
 Public Class FinderTests
     Implements IDisposable
 
@@ -134,7 +134,7 @@ Public Class FinderTests
 
 End Class
 
-''' <summary>The finder's menus and dialogs (F9-F14).</summary>
+''' <summary>The finder's menus and dialogs.</summary>
 Public Class FinderMenuTests
     Implements IDisposable
 

@@ -1,6 +1,6 @@
 Imports xgAFSetup3_3
 
-''' <summary>Address Finder Setup's file imports (S3-S10), each through the setup form's Import button.</summary>
+''' <summary>Address Finder Setup's file imports, each through the setup form's Import button.</summary>
 Public Class ImportTests
     Implements IDisposable
 

@@ -5,7 +5,7 @@ Imports XGLicense
 Imports XGLicensing
 
 ''' <summary>
-''' The licensing, core and INI libraries (L1-L6). No licence key is made: every serial here is
+''' The licensing, core and INI libraries. No licence key is made: every serial here is
 ''' made up and is refused, which is what the tests check.
 ''' </summary>
 Public Class LicenceFileTests
@@ -77,7 +77,7 @@ Public Class LicenceFileTests
 
 End Class
 
-''' <summary>The installer custom actions, called with the Session that Windows Installer would hand in (L2).</summary>
+''' <summary>The installer custom actions, called with the Session that Windows Installer would hand in.</summary>
 Public Class CustomActionTests
 
     Private Shared Function Installing(ByVal key As String) As Session
@@ -184,7 +184,7 @@ Public Class CustomActionTests
 
 End Class
 
-''' <summary>The registry-based licence check (L3).</summary>
+''' <summary>The registry-based licence check.</summary>
 Public Class ValidationTests
 
     <Fact>
@@ -223,7 +223,7 @@ Public Class ValidationTests
 
 End Class
 
-''' <summary>Licence data and its product subclasses (L4).</summary>
+''' <summary>Licence data and its product subclasses.</summary>
 Public Class LicenceDataTests
 
     <Fact>
@@ -271,7 +271,7 @@ Public Class LicenceDataTests
 
 End Class
 
-''' <summary>The core library's extensions, plug-in loader and dictionary (L5).</summary>
+''' <summary>The core library's extensions, plug-in loader and dictionary.</summary>
 Public Class CoreTests
 
     <Fact>
@@ -326,7 +326,7 @@ Public Class CoreTests
 
 End Class
 
-''' <summary>The INI functions (L6).</summary>
+''' <summary>The INI functions.</summary>
 Public Class IniTests
 
     <Fact>

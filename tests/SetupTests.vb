@@ -1,6 +1,6 @@
 Imports xgAFSetup3_3
 
-''' <summary>Address Finder Setup: form load, indexing, deleting, points and about (S2, S13, S14, S16, S17).</summary>
+''' <summary>Address Finder Setup: form load, indexing, deleting, points and about.</summary>
 Public Class SetupTests
     Implements IDisposable
 
